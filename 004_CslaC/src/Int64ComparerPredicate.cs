@@ -1,0 +1,41 @@
+using System;
+using System.ComponentModel;
+
+namespace CslaC
+{
+    /// <summary>
+    /// Matches items whose Int64 property equals the parsed value. Null or empty text is rejected,
+    /// so the null keyword throws. Overflowing or non-numeric text makes Parse throw when the
+    /// filter is set.
+    /// </summary>
+    internal class Int64ComparerPredicate
+    {
+        Int64 m_value;
+        PropertyDescriptor m_property;
+
+        public Int64ComparerPredicate(PropertyDescriptor property, string value)
+        {
+            if (property == null)
+                throw new ArgumentNullException("property");
+            if (property.PropertyType != typeof(Int64))
+                throw new ArgumentException("property");
+            if (String.IsNullOrEmpty(value))
+                throw new ArgumentNullException("value");
+
+            m_property = property;
+            m_value = Int64.Parse(value);
+        }
+
+        public bool Matches(object item)
+        {
+            if (item == null)
+                throw new ArgumentNullException("item");
+
+            if (m_property.ComponentType != item.GetType())
+                throw new ArgumentException("item");
+
+            Int64 itemValue = (Int64)m_property.GetValue(item);
+            return m_value.CompareTo(itemValue) == 0;
+        }
+    }
+}
