@@ -39,7 +39,7 @@ namespace CslaC
             else
             {
                 //For Like Search
-                if ((m_value).IndexOfAny(new char[2] { '%', '*' }) > -1)
+                if (m_value != null && (m_value).IndexOfAny(new char[2] { '%', '*' }) > -1)
                 {
                     StringBuilder sb = new StringBuilder();
                     // Only the start is anchored. "ab*" becomes ^ab.* and "a*z" becomes ^a.*z, so
