@@ -109,7 +109,7 @@ End Class
   ''' <summary>
   ''' Rejects a name already in the list. Items created through AddNewCore skip this check.
   ''' </summary>
-  Public Function Add(ByVal Actvty As String) As Activity
+  Public Overloads Function Add(ByVal Actvty As String) As Activity
     If Not Me.Contains(Actvty) Then
       Dim item As Activity = Activity.NewActivity
       item.Activity = Actvty

@@ -1316,6 +1316,73 @@ Public Class LordeNoWorkspace
         Me.MarkOld()
     End Sub
 
+    ''' <summary>
+    ''' The reverse of SaveToFile for this workspace's type. A file of another type is refused, and
+    ''' a statement of format version 0 is brought up to version 1.
+    ''' </summary>
+    Public Sub LoadFromFile(ByVal Filename As String)
+        Select Case Utilities.ParseFileExtension(Filename)
+            Case "sfm"
+                If mWorkspaceType <> WorkspaceTypes.SOF Then Throw New Exception("Invalid file type.")
+            Case "lym"
+                If mWorkspaceType <> WorkspaceTypes.Laytime Then Throw New Exception("Invalid file type.")
+            Case "sft"
+                If mWorkspaceType <> WorkspaceTypes.SOFTemplate Then Throw New Exception("Invalid file type.")
+            Case "lyt"
+                If mWorkspaceType <> WorkspaceTypes.LaytimeTemplate Then Throw New Exception("Invalid file type.")
+        End Select
+
+        If IsStatement() Then
+            Dim data As dsLordeNoDocument = Utilities.ReadFromDocumentFile(Filename)
+            Dim workspacefields As dsLordeNoDocument.WorkspaceFieldsRow = data.WorkspaceFields.Rows(0)
+
+            If workspacefields.WorkspaceType <> mWorkspaceType Then Throw New Exception("Invalid file type.")
+            mVesselOnDemurrageOverride = New Date(workspacefields.VesselOnDemurrageOverride)
+            mStatementTemplate = workspacefields.StatementTemplate & Nothing
+            mDemurrageRate = workspacefields.DemurrageRate
+            mDespatchRate = workspacefields.DespatchRate
+            mCargoQuantity = workspacefields.CargoQuantity
+            mCargoRate = workspacefields.CargoRate
+            mFreeTimeDays = workspacefields.FreeTimeDays
+            mFreeTimeHours = workspacefields.FreeTimeHours
+            mFreeTimeMinutes = workspacefields.FreeTimeMinutes
+            mFreeTimeEndOverride = New Date(workspacefields.FreeTimeEndOverride)
+            mAmountDueOverride = workspacefields.AmountDueOverride
+            mOverrideAmountDue = workspacefields.OverrideAmountDue
+            mTimeAllowed = workspacefields.TimeAllowed
+            mTimeUsed = workspacefields.TimeUsed
+            mTimeLost = workspacefields.TimeLost
+            mAmountDue = workspacefields.AmountDue
+            mFreeTimeAllowed = workspacefields.FreeTimeAllowed
+            mFreeTimeUsed = workspacefields.FreeTimeUsed
+            mSoFReportPrivateKey = workspacefields.SoFReportPrivateKey & Nothing
+            mSoFReportPublicKey = workspacefields.SoFReportPublicKey & Nothing
+            mDataFormatVersion = workspacefields.DataFormatVersion
+            mRecalculateNeeded = workspacefields.RecalculateNeeded
+            mStatementDocument = workspacefields.StatementDocument & Nothing
+            mSplitTimes = workspacefields.SplitTimes
+            mAllCaps = workspacefields.AllCaps
+            mDocumentChanged = workspacefields.DocumentChanged
+            mWorkTimesChanged = workspacefields.WorkTimesChanged
+            mCalculationChanged = workspacefields.CalculationChanged
+
+            mCommonFields = CommonFields.GetCommonFields(data.CommonFields)
+            mWorkTimes = WorkTimes.GetWorkTimes(data.WorkTimes, mWorkspaceType = WorkspaceTypes.Laytime)
+            mWorkTimes.DemurrageID = New Guid(workspacefields.DemurrageID)
+            mWorkTimes.FreeTimeEndID = New Guid(workspacefields.FreeTimeEndID)
+            mDisplayTimes = Nothing
+
+            If mDataFormatVersion = 0 Then Me.UpdateFrom0to1()
+        ElseIf IsTemplate() Then
+            Dim templaterow As dsStatementTemplate.TemplateRow = Utilities.ReadFromTemplateFile(Filename).Template.Rows(0)
+
+            If templaterow.WorkspaceType <> mWorkspaceType Then Throw New Exception("Invalid template type.")
+            mStatementDocument = templaterow.Body & Nothing
+        End If
+
+        Me.MarkOld()
+    End Sub
+
     Public Overrides Function Save() As LordeNoWorkspace
         Return Nothing
     End Function
@@ -1360,7 +1427,6 @@ Public Class LordeNoWorkspace
         Try
             ' The timeout is 10,000 ms, which is 10 seconds.
             services.Timeout = 10000
-            services.Url = "https://downloads.reports.example/webservice/SofReportService.asmx"
 
             response = services.CreateOrUpdateSofReport(report)
 
@@ -1401,7 +1467,6 @@ Public Class LordeNoWorkspace
 
         Using services As New SofReportService()
             services.Timeout = 10000
-            services.Url = "https://downloads.reports.example/webservice/SofReportService.asmx"
 
             response = services.LoadSofReport(mSoFReportPublicKey)
 

@@ -10,8 +10,6 @@ namespace Csla
         // DateTime.MinValue (the default) is the empty date.
         private DateTime _date;
 
-        public SmartDate(DateTime value) { _date = value; }
-
         public bool IsEmpty { get { return _date == DateTime.MinValue; } }
 
         public DateTime Date { get { return _date; } }
