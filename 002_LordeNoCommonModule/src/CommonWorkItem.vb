@@ -1465,7 +1465,6 @@ Public Class CommonWorkItem
         Dim ThisRelease As ApplicationVersionComposite
         Using WebService As New Service1
             WebService.Timeout = 15000
-            WebService.Url = "http://downloads.telmevio.com/webservice/Service1.asmx"
             'Make sure we can reach the server
             Try
                 ThisRelease = WebService.getAppVersion("sofmaster")
@@ -1806,6 +1805,7 @@ Public Class CommonWorkItem
     Public Enum ApplicationModes
         SOF
         Laytime
+        Master
     End Enum
 
 End Class

@@ -37,7 +37,7 @@ Public Class NewWorkspace
         If Me.rbSoF.Checked Then
             Return LordeNoWorkspace.WorkspaceTypes.SoF
         ElseIf Me.rbLaytime.Checked Then
-            Return LordeNoWorkspace.WorkspaceTypes.LTStatement
+            Return LordeNoWorkspace.WorkspaceTypes.Laytime
         Else
             ' Reached after Cancel with nothing checked, so check Canceled first.
             Throw New Exception("No workspace type selected.")

@@ -23,7 +23,7 @@ Partial Class StatementPreview
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.TextControl1 = New LordeNo.WinLibrary.MyTXTextControl
+        Me.TextControl1 = New LordeNo.CommonModule.MyTXTextControl
         Me.SuspendLayout()
         '
         'TextControl1
@@ -47,6 +47,6 @@ Partial Class StatementPreview
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents TextControl1 As LordeNo.WinLibrary.MyTXTextControl
+    Friend WithEvents TextControl1 As LordeNo.CommonModule.MyTXTextControl
 
 End Class

@@ -6,7 +6,7 @@ Public Class WelcomeForm
     ''' <summary>
     ''' Every request and purchase link is built from this base address.
     ''' </summary>
-    Private mSubscriptionUrl As String = "https://app.subscriptions.example"
+    Private mSubscriptionUrl As String = My.Settings.SubscriptionUrl
     Private mId As String
     Private mSubscription As Subscription
 
