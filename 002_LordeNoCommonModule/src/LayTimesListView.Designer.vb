@@ -600,7 +600,7 @@ Partial Class LayTimesListView
         '
         'OverrideAmountDueCheckBox
         '
-        Me.OverrideAmountDueCheckBox.DataBindings.Add(New System.Windows.Forms.Binding("CheckState", Me.LordeNoWorkspaceBindingSource, "OverrideAmountDue", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
+        Me.OverrideAmountDueCheckBox.DataBindings.Add(New System.Windows.Forms.Binding("Checked", Me.LordeNoWorkspaceBindingSource, "OverrideAmountDue", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.OverrideAmountDueCheckBox.Location = New System.Drawing.Point(145, 95)
         Me.OverrideAmountDueCheckBox.Name = "OverrideAmountDueCheckBox"
         Me.OverrideAmountDueCheckBox.Size = New System.Drawing.Size(104, 24)

@@ -61,6 +61,12 @@ namespace Microsoft.Practices.CompositeUI.WinForms
 
         public event EventHandler<WorkspaceEventArgs> SmartPartActivated;
 
+        // Mono's SelectedTab throws when the selected index outlived the removed pages.
+        private TabPage Selected
+        {
+            get { return SelectedIndex >= 0 && SelectedIndex < TabPages.Count ? TabPages[SelectedIndex] : null; }
+        }
+
         public void Show(object smartPart)
         {
             Show(smartPart, new TabSmartPartInfo { Title = ((Control)smartPart).Text });
@@ -69,7 +75,7 @@ namespace Microsoft.Practices.CompositeUI.WinForms
         public void Show(object smartPart, TabSmartPartInfo info)
         {
             TabPage page = PageOf(smartPart);
-            TabPage selected = SelectedTab;
+            TabPage selected = Selected;
             if (page == null)
             {
                 Control control = (Control)smartPart;
@@ -84,6 +90,7 @@ namespace Microsoft.Practices.CompositeUI.WinForms
                 {
                     TabPages.Add(page);
                 }
+                page.Bounds = DisplayRectangle; // Mono sizes a new page only at the next layout
             }
             page.Text = info.Title;
             page.ToolTipText = info.Description;
@@ -130,7 +137,7 @@ namespace Microsoft.Practices.CompositeUI.WinForms
         /// </summary>
         private void RaiseActivated()
         {
-            object smartPart = SelectedTab == null ? null : SelectedTab.Tag;
+            object smartPart = Selected == null ? null : Selected.Tag;
             if (smartPart != null && smartPart != mActive)
             {
                 mActive = smartPart;
