@@ -105,6 +105,7 @@ namespace LaytimeMaster
 			//
 			//LabelProductName
 			//
+			this.LabelProductName.AutoSize = true;
 			this.LabelProductName.Font = new Font("Microsoft Sans Serif", 8.25F, FontStyle.Bold, GraphicsUnit.Point, Conversions.ToByte("0"));
 			this.LabelProductName.Location = new Point(145, 25);
 			this.LabelProductName.Margin = new Padding(6, 0, 3, 0);

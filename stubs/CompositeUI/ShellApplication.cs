@@ -38,7 +38,14 @@ namespace Microsoft.Practices.CompositeUI.WinForms
                 RootWorkItem.Run();
 
                 splash.Close();
-                Application.Run(Shell);
+                try
+                {
+                    Application.Run(Shell);
+                }
+                catch (ObjectDisposedException) when (Shell.IsDisposed)
+                {
+                    // Mono throws here when the shell closed itself while loading; the run is over.
+                }
             }
             catch (Exception ex)
             {
