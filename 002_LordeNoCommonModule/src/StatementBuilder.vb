@@ -759,6 +759,7 @@ Public Class StatementBuilder
             ' Also removes any field left blank or set to "NOT FOUND" by PopulateField, so
             ' unresolved merge fields never print in the footer.
             If fld.Start > sofFooterStart OrElse fld.Text = "NOT FOUND" OrElse Len(Trim(fld.Text)) = 0 Then
+                If fld.Start <= sofFooterStart Then sofFooterStart -= fld.Length
                 hf.TextFields.Remove(fld)
             End If
         End While

@@ -94,7 +94,7 @@ Public NotInheritable Class ModuleHost
             Sub(f)
                 Dim nameBox As Control = AllControls(f).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)
                 nameBox.Text = filename
-                CType(AllControls(f).First(Function(c) TypeOf c Is Button AndAlso (c.Text = "&Save" OrElse c.Text = "&Open")), Button).PerformClick()
+                CType(AllControls(f).First(Function(c) TypeOf c Is Button AndAlso (c.Text.Replace("&", "") = "Save" OrElse c.Text.Replace("&", "") = "Open")), Button).PerformClick()
             End Sub)
     End Sub
 
@@ -172,6 +172,9 @@ Public NotInheritable Class ModuleHost
     Public Shared Sub Prepare()
         StartServer()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(DataFolder, "config"))
+        ' A one-way call's connection stays busy until the thread that made it takes its completion;
+        ' a test's last calls keep theirs once its thread has moved on, so they are not counted.
+        Net.ServicePointManager.FindServicePoint(New Uri("http://127.0.0.1:" & Port)).ConnectionLimit = 1000
     End Sub
 
     Private Shared Sub StartServer()
