@@ -756,7 +756,7 @@ Public Class CommonWorkItem
             Return "Untitled"
         Else
             sTemp = FilePath
-            s = Split(sTemp, "\")
+            s = Split(Replace(sTemp, "/", "\"), "\")
             sTemp = s(s.Length - 1)
             If Microsoft.VisualBasic.Right(sTemp, 3) = "stx" Then
                 sTemp = Microsoft.VisualBasic.Left(sTemp, Len(sTemp) - 10)

@@ -18,6 +18,7 @@ Public NotInheritable Class SofMode
                                 <configSections>
                                     <sectionGroup name="applicationSettings" type="System.Configuration.ApplicationSettingsGroup, System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089">
                                         <section name="LordeNo.CommonModule.My.MySettings" type="System.Configuration.ClientSettingsSection, System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089"/>
+                                        <section name="LordeNo.Library.My.MySettings" type="System.Configuration.ClientSettingsSection, System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089"/>
                                     </sectionGroup>
                                 </configSections>
                                 <applicationSettings>
@@ -25,6 +26,9 @@ Public NotInheritable Class SofMode
                                         <setting name="PeldaTra_com_telmevio_downloads_Service1" serializeAs="String"><value><%= local %>/webservice/Service1.asmx</value></setting>
                                         <setting name="SubscriptionUrl" serializeAs="String"><value><%= local %></value></setting>
                                     </LordeNo.CommonModule.My.MySettings>
+                                    <LordeNo.Library.My.MySettings>
+                                        <setting name="LordeNo_Library_com_telmevio_downloads_SofReportService_SofReportService" serializeAs="String"><value><%= local %>/webservice/SofReportService.asmx</value></setting>
+                                    </LordeNo.Library.My.MySettings>
                                 </applicationSettings>
                             </configuration>
         configuration.Save(config)
