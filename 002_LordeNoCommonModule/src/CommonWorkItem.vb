@@ -1244,6 +1244,7 @@ Public Class CommonWorkItem
             EndAllEdits()
             Dim MasterLink As New MasterLinkForm
             MasterLink.ShowDialog()
+            MasterLink.Dispose() 'Under Mono a form's browser left to the finalizer can stop the next form's browser.
             If Len(MasterLink.MasterLink) > 0 Then
                 OnStatusTextUpdate("Updating data from the web...", Cursors.WaitCursor)
                 mLordeNoWorkspace.UpdateSoFReport(MasterLink.MasterLink)

@@ -79,11 +79,9 @@ namespace WebServices
                 Reply(context.Response, 500, "text/xml; charset=utf-8", Envelope(answer));
                 return;
             }
-            // One-way operations get no body, as an .asmx service answers them.
-            if (answer == null)
-                Reply(context.Response, 202, "text/xml; charset=utf-8", new byte[0]);
-            else
-                Reply(context.Response, 200, "text/xml; charset=utf-8", Envelope(answer));
+            // One-way operations get an empty envelope: Mono's client keeps the connection of an
+            // asynchronous call whose answer has no body, and with two kept every later call waits.
+            Reply(context.Response, 200, "text/xml; charset=utf-8", Envelope(answer));
         }
 
         static byte[] Envelope(XElement content)

@@ -37,7 +37,6 @@ Public NotInheritable Class ModuleHost
         Prepare()
         PointSettingsAtServer()
         Messages.Clear()
-        Answers.Clear()
         StartAnswering()
 
         Dim fileSite As New ToolStripSeparator With {.Visible = False}
@@ -172,29 +171,23 @@ Public NotInheritable Class ModuleHost
     Public Shared Sub Prepare()
         StartServer()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(DataFolder, "config"))
-        ' A one-way call's connection stays busy until the thread that made it takes its completion;
-        ' a test's last calls keep theirs once its thread has moved on, so they are not counted.
-        Net.ServicePointManager.FindServicePoint(New Uri("http://127.0.0.1:" & Port)).ConnectionLimit = 1000
     End Sub
 
     Private Shared Sub StartServer()
-        If mServer IsNot Nothing Then Exit Sub
-        Try
-            Using running As New Net.Sockets.TcpClient("127.0.0.1", Port)
-            End Using
-            Exit Sub ' started by the test domain beside this one
-        Catch ex As Net.Sockets.SocketException
-        End Try
+        ' Started once a process: the SOF domain shares the test domain's server.
+        If Environment.GetEnvironmentVariable("LORDENO_TEST_SERVER") IsNot Nothing Then Exit Sub
         Directory.CreateDirectory(Path.Combine(DataFolder, "server", "versions"))
         ' The published version is the one running, so the start-up update check finds none newer.
         File.WriteAllText(Path.Combine(DataFolder, "server", "versions", "sofmaster.txt"), "0.0.0.0 2099-12-31 http://127.0.0.1:" & Port & "/setup.msi")
         Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "webservices.exe")
         mServer = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & Port & " """ & Path.Combine(DataFolder, "server") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         mServer.StandardOutput.ReadLine()
+        Environment.SetEnvironmentVariable("LORDENO_TEST_SERVER", DataFolder)
         AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() If Not mServer.HasExited Then mServer.Kill()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Answers.Clear() ' answers given before the host are for the dialogs of its module's start
         Shell.Dispose()
         Application.DoEvents()
     End Sub
