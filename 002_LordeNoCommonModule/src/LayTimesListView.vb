@@ -236,9 +236,13 @@ Public Class LayTimesListView
         End Try
     End Sub
     Private Sub WorkTimeDataGridView_RowLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles WorkTimeDataGridView.RowLeave
+        ' Mono raises RowLeave on every move of the current cell, also within the row, and its grid
+        ' cannot take the list being reset during the move, so the sort waits until the move is done.
+        If mSortNeeded Then BeginInvoke(New MethodInvoker(Sub() SortAfterRowLeave(e.RowIndex)))
+    End Sub
+    Private Sub SortAfterRowLeave(ByVal leftRow As Integer)
         Try
-
-            If mSortNeeded Then
+            If mSortNeeded AndAlso WorkTimeDataGridView.CurrentCellAddress.Y <> leftRow Then
                 mView.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
                 mSortNeeded = False
                 ' After a sort the old index may point at a different item, so focus goes to the

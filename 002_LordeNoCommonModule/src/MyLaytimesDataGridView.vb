@@ -23,6 +23,16 @@ Public Class MyLaytimesDataGridView
         Return True
     End Function
 
+    ''' <summary>
+    ''' Mono's grid does not ask the bound WorkTime for its broken rules (IDataErrorInfo), so they
+    ''' are put on the row, whose header then shows them, each time the row is drawn.
+    ''' </summary>
+    Protected Overrides Sub OnRowPrePaint(ByVal e As System.Windows.Forms.DataGridViewRowPrePaintEventArgs)
+        Dim info As System.ComponentModel.IDataErrorInfo = TryCast(Rows(e.RowIndex).DataBoundItem, System.ComponentModel.IDataErrorInfo)
+        If info IsNot Nothing Then Rows(e.RowIndex).ErrorText = info.Error
+        MyBase.OnRowPrePaint(e)
+    End Sub
+
     Public ReadOnly Property CanCopy() As Boolean Implements MenuManagers.ISupportsEdit.CanCopy
         Get
             ' Copy is enabled only when at least one whole row is selected. Selecting single

@@ -166,10 +166,16 @@ Public Class WorkTimesListView
 
     'Catch both mouse clicks and key strokes
     Private Sub WorkTimeDataGridView_RowLeave(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles WorkTimeDataGridView.RowLeave
+        ' Mono raises RowLeave on every move of the current cell, also within the row, and its grid
+        ' cannot take the list being reset during the move, so the sort waits until the move is done.
+        If mSortNeeded Then BeginInvoke(New MethodInvoker(Sub() SortAfterRowLeave(e.RowIndex)))
+    End Sub
+
+    Private Sub SortAfterRowLeave(ByVal leftRow As Integer)
         Try
             ' The sort is deferred until the row is left, so an edited row does not jump away
             ' while it is still being typed in.
-            If mSortNeeded Then
+            If mSortNeeded AndAlso WorkTimeDataGridView.CurrentCellAddress.Y <> leftRow Then
                 'sort timestarts etc just as database sorted them
                 mView.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
                 mSortNeeded = False

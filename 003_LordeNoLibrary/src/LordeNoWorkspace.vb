@@ -604,6 +604,7 @@ Public Class LordeNoWorkspace
             DemurrageFound = True
         End If
 
+        Dim PreviousTimeUsed As Decimal = mTimeUsed
         mTimeUsed = Nothing
         mFreeTimeUsed = Nothing
 
@@ -743,8 +744,10 @@ Public Class LordeNoWorkspace
                     CurrentActivity2.TimeUsed = 0
                     CurrentActivity2.RunningTimeUsed = CType(mTimeUsed / 864000000000.0, Decimal)
                     If CurrentActivity2.LaytimePercent <> 0 Then
-                        ' This throws before the totals and change notifications below run, so
-                        ' TimeUsed, TimeLost and AmountDue are not updated.
+                        ' This throws before the totals and change notifications below run. The
+                        ' last calculation's total replaces the ticks summed so far, so TimeUsed,
+                        ' TimeLost and AmountDue keep their last values.
+                        mTimeUsed = PreviousTimeUsed
                         Throw New Exception("The laytime clock stops at the start time of the last activity on the laytime statement.  Therefore, the last activity has no duration and must have a laytime percent to count of zero.")
                     End If
                 End If
