@@ -12,7 +12,8 @@ if [ -n "$need" ]; then
 fi
 export MONO_IOMAP=all
 dotnet build MasterSuite.sln -c Release -nologo -v q || exit 1
-runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+packages=$(dotnet nuget locals global-packages --list | sed "s/^global-packages: //")
+runner="${packages%/}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 passed=0; failed=0; status=0
 for dll in tests/CsTests/bin/Release/net48/CsTests.dll tests/VbTests/bin/Release/net48/VbTests.dll; do
   [ -f "$dll" ] || continue
