@@ -152,7 +152,7 @@ Public Class SofModeActivityJobTests
     Public Shared Sub HeaderAndSplitBody()
         Using host As ModuleHost = Ui.NewStatement()
             Dim grid As DataGridView = Ui.Find(Of DataGridView)(host, "WorkTimeDataGridView")
-            Dim workspace As LordeNoWorkspace = Ui.Workspace(host)
+            Dim workspace As LordeNoWorkspace = host.Statement()
             Dim header As New DataGridViewCellMouseEventArgs(grid.Columns("Activity").Index, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
             Ui.Raise(grid, "OnColumnHeaderMouseDoubleClick", header)
             Assert.Equal("Activity* (Print in ALL CAPS)", grid.Columns("Activity").HeaderText)
@@ -222,7 +222,7 @@ Public Class SofModeActivityJobTests
 
     Public Shared Sub CopyRefusesBody()
         Using host As ModuleHost = Ui.NewStatement()
-            Dim rows As New CslaC.BindingListView(Of WorkTime)(Ui.Workspace(host).WorkTimes)
+            Dim rows As New CslaC.BindingListView(Of WorkTime)(host.Statement().WorkTimes)
             Dim refused As Exception = Assert.ThrowsAny(Of Exception)(Sub() host.Work.CopyWorkTimesToClipboard(rows, True, 49))
             Assert.Equal("The maximum length of the clipboard text must be at least 50.", refused.Message)
         End Using
@@ -242,8 +242,7 @@ Friend NotInheritable Class Ui
     ''' <summary>A control of the shown activities view (or of a window) by its name.</summary>
     Shared Function Find(Of T As Control)(ByVal where As Object, ByVal name As String) As T
         If TypeOf where Is ModuleHost Then
-            Dim work As CommonWorkItem = CType(where, ModuleHost).Work
-            where = If(work.SmartParts("LayTimesListView"), work.SmartParts("WorkTimesListView"))
+            where = CType(where, ModuleHost).ActivitiesView()
         End If
         Return CType(CType(where, Control).Controls.Find(name, True).Single, T)
     End Function
@@ -254,11 +253,6 @@ Friend NotInheritable Class Ui
 
     Shared Function Item(ByVal grid As DataGridView, ByVal row As Integer) As WorkTime
         Return CType(grid.Rows(row).DataBoundItem, WorkTime)
-    End Function
-
-    ''' <summary>The statement the view shows, as its bound controls hold it.</summary>
-    Shared Function Workspace(ByVal host As ModuleHost) As LordeNoWorkspace
-        Return CType(CType(Find(Of CheckBox)(host, "SplitTimesCheckBox").DataBindings(0).DataSource, BindingSource).DataSource, LordeNoWorkspace)
     End Function
 
     ''' <summary>Selects the cell, types the text into its editor and ends the edit; then lets queued work run.</summary>

@@ -72,6 +72,17 @@ Public NotInheritable Class ModuleHost
         Listener.RequestShutdown()
     End Sub
 
+    ''' <summary>The activities view that is shown (laytime or SOF).</summary>
+    Public Function ActivitiesView() As Control
+        Return CType(If(Work.SmartParts("LayTimesListView"), Work.SmartParts("WorkTimesListView")), Control)
+    End Function
+
+    ''' <summary>The statement the activities view shows, as its bound controls hold it.</summary>
+    Public Function Statement() As LordeNo.Library.LordeNoWorkspace
+        Dim box As Control = ActivitiesView().Controls.Find("SplitTimesCheckBox", True).Single
+        Return CType(CType(box.DataBindings(0).DataSource, BindingSource).DataSource, LordeNo.Library.LordeNoWorkspace)
+    End Function
+
     ''' <summary>Runs a command as its menu item or toolbar button does.</summary>
     Public Sub Execute(ByVal command As String)
         Root.Commands(command).Execute()

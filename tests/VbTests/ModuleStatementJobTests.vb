@@ -25,21 +25,6 @@ Public Class ModuleStatementJobTests
         CType(Builder(host).Controls.Find("ToolStrip1", True)(0), ToolStrip).Items(button).PerformClick()
     End Sub
 
-    Private Shared Function Activities(ByVal host As ModuleHost) As Control
-        Return If(CType(host.Work.SmartParts("LayTimesListView"), Control), CType(host.Work.SmartParts("WorkTimesListView"), Control))
-    End Function
-
-    Private Shared Function AllOf(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllOf(c)))
-    End Function
-
-    ''' <summary>The statement the activities view is bound to.</summary>
-    Private Shared Function Workspace(ByVal host As ModuleHost) As LordeNoWorkspace
-        Return AllOf(Activities(host)).SelectMany(Function(c) c.DataBindings.Cast(Of Binding)) _
-            .Select(Function(b) TryCast(b.DataSource, BindingSource)) _
-            .First(Function(s) s IsNot Nothing AndAlso TypeOf s.DataSource Is LordeNoWorkspace).DataSource
-    End Function
-
     Private Shared Function PartText(ByVal hf As HeaderFooter) As String
         Return String.Concat(Enumerable.Range(1, hf.TextChars.Count).Select(Function(i) hf.TextChars(i).Char))
     End Function
@@ -48,7 +33,7 @@ Public Class ModuleStatementJobTests
     Private Shared Function NewLaytime() As ModuleHost
         Dim host As New ModuleHost()
         host.Execute("NewWorkspace")
-        Dim ws As LordeNoWorkspace = Workspace(host)
+        Dim ws As LordeNoWorkspace = host.Statement()
         ws.CargoQuantity = 10000 : ws.CargoRate = 5000 : ws.DemurrageRate = 1000 : ws.DespatchRate = 500
         ws.WorkTimes.Remove(ws.WorkTimes(0))
         LibraryWorkspaceTests.AddLine(ws, "2024-03-04", "0800", "NOR tendered", "0")
@@ -58,7 +43,7 @@ Public Class ModuleStatementJobTests
     End Function
 
     Private Shared Sub Calculate(ByVal host As ModuleHost)
-        CType(Activities(host).Controls.Find("CalculateButton", True)(0), IButtonControl).PerformClick()
+        CType(host.ActivitiesView().Controls.Find("CalculateButton", True)(0), IButtonControl).PerformClick()
     End Sub
 
     ''' <summary>A laytime template file: the bundled template with the given text at its end.</summary>
@@ -83,7 +68,7 @@ Public Class ModuleStatementJobTests
             host.Work.RenderPreview(False)
             host.Work.RenderPreview(False) ' a merge again starts from the template's table
 
-            Dim tx As TextControl = Editor(host), ws As LordeNoWorkspace = Workspace(host)
+            Dim tx As TextControl = Editor(host), ws As LordeNoWorkspace = host.Statement()
             Dim tbl As Table = tx.Tables.GetItem(32000)
             Assert.True(ws.DisplayTimes.Count > 3)
             Assert.Equal(1 + ws.DisplayTimes.Count, tbl.Rows.Count)
@@ -106,9 +91,9 @@ Public Class ModuleStatementJobTests
     <Fact>
     Public Sub Merge_InvalidOrNotCalculated_IsRefusedAndLeavesTheTemplate()
         Using host As ModuleHost = NewLaytime()
-            Dim blank As WorkTime = Workspace(host).WorkTimes.AddNew()
+            Dim blank As WorkTime = host.Statement().WorkTimes.AddNew()
             Click(host, "MergeStatementTsb")
-            Workspace(host).WorkTimes.Remove(blank)
+            host.Statement().WorkTimes.Remove(blank)
             Click(host, "MergeStatementTsb")
 
             Assert.Equal(2, ModuleHost.Messages.Count)
@@ -186,14 +171,14 @@ Public Class ModuleStatementJobTests
             ModuleHost.AnswerMessage("replace your existing statement with a saved template", DialogResult.Yes)
             ModuleHost.AnswerFile(file)
             host.Execute("SwitchTemplate")
-            Assert.Equal(3, Workspace(host).WorkTimes.Count)
+            Assert.Equal(3, host.Statement().WorkTimes.Count)
             Calculate(host)
             host.Work.RenderPreview(False)
 
             Dim tx As TextControl = Editor(host)
             Assert.Single(ModuleHost.Messages)
             Assert.EndsWith(vbLf & "Signed for the owners", tx.Text)
-            Assert.Equal(1 + Workspace(host).DisplayTimes.Count, tx.Tables.GetItem(32000).Rows.Count)
+            Assert.Equal(1 + host.Statement().DisplayTimes.Count, tx.Tables.GetItem(32000).Rows.Count)
         End Using
     End Sub
 
@@ -221,7 +206,7 @@ Public Class ModuleStatementJobTests
     Private Shared Function NewSof() As ModuleHost
         Dim host As New ModuleHost()
         host.Execute("NewWorkspace")
-        Dim wt As WorkTime = Workspace(host).WorkTimes(0)
+        Dim wt As WorkTime = host.Statement().WorkTimes(0)
         wt.Activity = "Vessel arrived" : wt.Remarks = "Pilot on board"
         wt.DateStartDisplay = "2024-03-04" : wt.TimeStartDisplay = "0800" : wt.DateEndDisplay = "2024-03-04" : wt.TimeEndDisplay = "0930"
         Return host
@@ -265,7 +250,7 @@ Public Class ModuleStatementJobTests
 
             Assert.Single(ModuleHost.Messages) ' the re-merge notice, before the first export
             Dim body() As String = {"STATEMENT OF FACTS", "Vessel arrived", "Pilot on board", "Master: ____"}
-            Dim footer() As String = {"Created with Telmevio Master Suite", "MasterLink: " & Workspace(host).SoFReportPublicKey.Replace(".", "")}
+            Dim footer() As String = {"Created with Telmevio Master Suite", "MasterLink: " & host.Statement().SoFReportPublicKey.Replace(".", "")}
             Assert.True(footer(1).Length > 12)
             Using pdftotext As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & files("PDF") & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
                 Dim text As String = pdftotext.StandardOutput.ReadToEnd()
