@@ -19,7 +19,7 @@ namespace LaytimeMaster
 
         /// <summary>
         /// Gates FormClosing. While false, every close attempt is cancelled and turned into a shutdown
-        /// request. Only the applicationshutdown and modulefailed subscriptions set it to true.
+        /// request. Only the applicationshutdown and modulefailed subscriptions and the expiry check set it to true.
         /// </summary>
         private bool mOkToShutdown = false;
 
@@ -132,9 +132,11 @@ namespace LaytimeMaster
             {
                 MessageBox.Show("This version of Telmevio Master Suite has expired. Please obtain the latest version at www.telmevio.com.");
                 this.Close();
+                // Whatever the answer to the shutdown request, the expired shell closes below.
+                mOkToShutdown = true;
             }
 
-            // A module failure signalled before Load closes the form straight away.
+            // A module failure signalled before Load, or the expiry, closes the form straight away.
             if (mOkToShutdown)
             {
                 this.Close();

@@ -16,7 +16,7 @@ Public Class MainForm
 
     ''' <summary>
     ''' Gates FormClosing. While False, every close attempt is cancelled and turned into a shutdown
-    ''' request. Only the applicationshutdown and modulefailed subscriptions set it to True.
+    ''' request. Only the applicationshutdown and modulefailed subscriptions and the expiry check set it to True.
     ''' </summary>
     Private mOkToShutdown As Boolean = False
 
@@ -157,11 +157,13 @@ Public Class MainForm
         If Today > ApplicationConstants.ExpirationDate Then
             MessageBox.Show("This version of Telmevio Master Suite has expired. Please obtain the latest version at www.telmevio.com.")
             ' This Close also passes through FormClosing. With the flag False it is cancelled and
-            ' a shutdown request is published instead.
+            ' a shutdown request is published instead, so the module can save or discard.
             Me.Close()
+            ' Whatever the answer to that request, the expired shell closes below.
+            mOkToShutdown = True
         End If
 
-        ' A module failure signalled before Load closes the form straight away.
+        ' A module failure signalled before Load, or the expiry, closes the form straight away.
         If mOkToShutdown Then
             Me.Close()
         End If

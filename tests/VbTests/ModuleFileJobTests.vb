@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Runtime.InteropServices
 Imports LordeNo.CommonModule
 Imports LordeNo.Library
 Imports Microsoft.Practices.CompositeUI.Commands
@@ -58,7 +57,7 @@ Public Class ModuleFileJobTests
     End Function
 
     ''' <summary>Writes a file of the type its name gives, as the programs write them.</summary>
-    Private Shared Function WriteFile(ByVal name As String) As String
+    Friend Shared Function WriteFile(ByVal name As String) As String
         Dim filename As String = FreshName(name)
         If name.EndsWith(".sfd") Then
             Dim key As String = "000000.0" ' unknown to the server
@@ -153,7 +152,6 @@ Public Class ModuleFileJobTests
     <Theory>
     <InlineData("ope:", "voyage.sfm", "SOF Master - Statement of Facts - voyage")>
     <InlineData("ope:", "standard.sft", "SOF Master - Statement of Facts Template - standard")>
-    <InlineData("new:", "standard.sft-hdstx", "SOF Master - Statement of Facts - Untitled")>
     <InlineData("ope:", "report.sfd", "Laytime Master - Laytime Statement - Untitled")>
     <InlineData("ope:", "unknown.sfd", "Error!")>
     Public Sub OpensTheFileOnTheCommandLine(ByVal prefix As String, ByVal name As String, ByVal title As String)
@@ -240,45 +238,13 @@ Public Class ModuleFileJobTests
     ''' loaded (the program then shows its expiry message and is ended here), or an error's title.
     ''' </summary>
     Private Shared Function StartWith(ByVal argument As String) As String
-        SofMode.WriteConfig()
-        Dim start As New ProcessStartInfo("mono", """SOF Master.exe"" """ & argument & """") With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
-        start.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(Folder, Guid.NewGuid.ToString("N"))
-        Using program As Process = Process.Start(start)
+        Using program As Process = SofMasterTests.Start(argument)
             Try
-                For i As Integer = 1 To 120
-                    Threading.Thread.Sleep(500)
-                    Dim shown As String = WindowNames().FirstOrDefault(Function(n) n.Contains(" - ") OrElse n = "Error!")
-                    If shown IsNot Nothing Then Return shown
-                Next
-                Return Nothing
+                Return SofMasterTests.WaitForWindow(Function(n) n.Contains(" - ") OrElse n = "Error!")
             Finally
                 program.Kill()
                 program.WaitForExit()
             End Try
         End Using
-    End Function
-
-    <DllImport("libX11")> Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
-    End Function
-    <DllImport("libX11")> Private Shared Function XDefaultRootWindow(ByVal display As IntPtr) As IntPtr
-    End Function
-    <DllImport("libX11")> Private Shared Function XQueryTree(ByVal display As IntPtr, ByVal window As IntPtr, ByRef root As IntPtr, ByRef parent As IntPtr, ByRef children As IntPtr, ByRef count As Integer) As Integer
-    End Function
-    <DllImport("libX11")> Private Shared Function XFetchName(ByVal display As IntPtr, ByVal window As IntPtr, ByRef name As IntPtr) As Integer
-    End Function
-
-    ''' <summary>One connection to the X display for the whole run.</summary>
-    Private Shared ReadOnly Display As IntPtr = XOpenDisplay(IntPtr.Zero)
-
-    ''' <summary>The names of the top-level windows on this test's X display.</summary>
-    Private Shared Function WindowNames() As List(Of String)
-        Dim names As New List(Of String)
-        Dim root, parent, children As IntPtr, count As Integer
-        XQueryTree(Display, XDefaultRootWindow(Display), root, parent, children, count)
-        For i As Integer = 0 To count - 1
-            Dim name As IntPtr
-            If XFetchName(Display, Marshal.ReadIntPtr(children, i * IntPtr.Size), name) <> 0 Then names.Add(Marshal.PtrToStringAnsi(name))
-        Next
-        Return names
     End Function
 End Class
