@@ -39,7 +39,19 @@ Public Class ActivitiesListView
         Me.Dispose()
     End Sub
 
+    Private Sub ActivitysDataGridView_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles ActivitysDataGridView.CellEndEdit
+        ' Ends the add of a typed new row at once. Mono's grid does not end it when it moves on to
+        ' a fresh new row, and on the way cancels the typed row.
+        Me.ActivitysBindingSource.EndEdit()
+    End Sub
+
     Private Sub ActivitiesListView_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        ' Mono's grid adds an item as soon as its new row is entered; those left blank are dropped
+        ' once the list is no longer bound.
+        Me.ActivitysBindingSource.DataSource = Nothing
+        For Each blank As Activity In mObject.Activitys.Where(Function(a) a.IsNew AndAlso a.Activity = "").ToList
+            mObject.Activitys.Remove(blank)
+        Next
         ' Runs on every disposal, not only OK, and fails if the controller was never injected or
         ' its work item is not a CommonWorkItem.
         mController.WorkItem.ActivitiesListDisposed()

@@ -14,9 +14,9 @@ namespace CslaC
     /// <remarks>
     /// <para>
     /// The view holds the source indexes of the visible items in view order. Sort and Filter
-    /// rebuild that order. Items added to the source afterwards (AddNew included) go to the end
-    /// of the view until the sort is applied again; removed items leave the view; a reset of the
-    /// source rebuilds the view.
+    /// rebuild that order. Items added to the source afterwards go to the end of the view until
+    /// the sort is applied again, except that an item added through AddNew takes its sorted place
+    /// at EndNew; removed items leave the view; a reset of the source rebuilds the view.
     /// </para><para>
     /// Sort takes "Property1 ASC, Property2 DESC"; values compare through IComparable, nulls
     /// first. Filter is evaluated by <see cref="DefaultFilterEngine{T}"/>.
@@ -32,6 +32,7 @@ namespace CslaC
         ListSortDescriptionCollection m_sorts;
         IFilterEngine<T> m_filter;
         bool m_adding;
+        object m_new;
 
         #endregion
 
@@ -157,15 +158,17 @@ namespace CslaC
         #region Adding
 
         /// <summary>
-        /// Adds a new item through the source list's AddNew and returns it. It is the last item
-        /// of the view until the sort is applied again.
+        /// Adds a new item through the source list's AddNew and returns it. It stays the last item
+        /// of the view until EndNew, or until the sort is applied again.
         /// </summary>
         public T AddNew()
         {
             m_adding = true;
             try
             {
-                return (T)m_bindingSource.AddNew();
+                T item = (T)m_bindingSource.AddNew();
+                m_new = item;
+                return item;
             }
             finally
             {
@@ -189,13 +192,27 @@ namespace CslaC
         }
 
         /// <summary>
-        /// Commits the new item at a view position through the source list.
+        /// Commits the new item at a view position through the source list. On a sorted view the
+        /// item added through AddNew then moves to its sorted place.
         /// </summary>
         public void EndNew(int itemIndex)
         {
+            if (itemIndex < 0 || itemIndex >= m_index.Count)
+                return;
             ICancelAddNew source = m_source as ICancelAddNew;
-            if (source != null && itemIndex >= 0 && itemIndex < m_index.Count)
+            if (source != null)
                 source.EndNew(m_index[itemIndex]);
+            if (m_sorts == null || !ReferenceEquals(this[itemIndex], m_new))
+                return;
+            m_new = null;
+            int item = m_index[itemIndex];
+            m_index.RemoveAt(itemIndex);
+            int place = 0;
+            while (place < m_index.Count && CompareSourceItems(m_index[place], item) < 0)
+                place++;
+            m_index.Insert(place, item);
+            if (place != itemIndex)
+                OnListChanged(new ListChangedEventArgs(ListChangedType.ItemMoved, place, itemIndex));
         }
 
         #endregion

@@ -84,19 +84,26 @@ namespace CsTests
         }
 
         [Fact]
-        public void AddNewRunsTheSourceAddNewCoreAndEndsTheView()
+        public void NewItemStaysLastUntilEndNewPutsItInSortedPlaceAndCancelNewRemovesIt()
         {
             ShipList list = Ships();
             BindingListView<Ship> view = new BindingListView<Ship>(list);
             view.Sort = "Name DESC";
             view.Filter = "Rank=1";
+            int movedTo = -1;
+            view.ListChanged += (s, e) => { if (e.ListChangedType == ListChangedType.ItemMoved) movedTo = e.NewIndex; };
             Ship added = view.AddNew();
             Assert.Equal(1, list.AddNewCoreCalls);
-            Assert.Contains(added, list);
+            added.Name = "Bravo";
             Assert.Same(added, view[view.Count - 1]);
+            ((ICancelAddNew)view).EndNew(view.Count - 1);
+            Assert.Equal(new[] { "Delta", "Bravo", "Alpha" }, Names(view));
+            Assert.Equal(1, movedTo);
+
+            Ship cancelled = view.AddNew();
             ((ICancelAddNew)view).CancelNew(view.Count - 1);
-            Assert.DoesNotContain(added, list);
-            Assert.Equal(new[] { "Delta", "Alpha" }, Names(view));
+            Assert.DoesNotContain(cancelled, list);
+            Assert.Equal(new[] { "Delta", "Bravo", "Alpha" }, Names(view));
         }
 
         [Fact]

@@ -103,6 +103,32 @@ Public Class ModuleActivityJobTests
             Assert.Empty(ModuleHost.Messages)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ANameTypedIntoTheNewRowOfTheMasterActivityListIsAddedAndSavedAndOffered()
+        Using host As ModuleHost = Ui.NewStatement()
+            host.Execute("EditActivitiesList")
+            Dim window As Form = Ui.Window("Edit Activities")
+            Dim grid As DataGridView = Ui.Find(Of DataGridView)(window, "ActivitysDataGridView")
+            grid.CurrentCell = grid.Rows(grid.NewRowIndex).Cells(0)
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = "Bunker barge alongside"
+            Ui.Raise(grid, "ProcessDataGridViewKey", New KeyEventArgs(Keys.Enter))
+            Ui.Find(Of Button)(window, "OKButton").PerformClick()
+            System.Windows.Forms.Application.DoEvents()
+
+            ' Saved, and without the blank items that Mono's grid adds for its new row.
+            Dim saved As List(Of String) = LordeNo.Library.Application.GetApplication().Activitys.Select(Function(a) a.Activity).ToList
+            Assert.Contains("Bunker barge alongside", saved)
+            Assert.DoesNotContain("", saved)
+            Dim activities As DataGridView = Ui.Find(Of DataGridView)(host, "WorkTimeDataGridView")
+            activities.CurrentCell = activities.Rows(0).Cells("Activity")
+            activities.BeginEdit(True)
+            Assert.Contains("Bunker barge alongside", CType(activities.EditingControl, TextBox).AutoCompleteCustomSource.Cast(Of String))
+            activities.EndEdit()
+            Assert.Empty(ModuleHost.Messages)
+        End Using
+    End Sub
 End Class
 
 ''' <summary>
