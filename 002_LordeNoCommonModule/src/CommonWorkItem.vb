@@ -1648,7 +1648,7 @@ Public Class CommonWorkItem
           "StartFragment:<<<<<<<3" & vbCrLf & _
           "EndFragment:<<<<<<<4" & vbCrLf & _
           "StartSelection:<<<<<<<3" & vbCrLf & _
-          "EndSelection:<<<<<<<3" & vbCrLf
+          "EndSelection:<<<<<<<4" & vbCrLf
 
         Dim StartHtml As String = _
         "<!DOCTYPE HTML PUBLIC ""-//W3C//DTD HTML 4.0 Transitional//EN""><HTML><HEAD><TITLE>HTML Clipboard</TITLE></HEAD><BODY><!--StartFragment-->"

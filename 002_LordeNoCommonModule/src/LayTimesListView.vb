@@ -62,6 +62,9 @@ Public Class LayTimesListView
         mView.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
         WorkTimeBindingSource.DataSource = mView
         LordeNoWorkspaceBindingSource.DataSource = mObject
+        ' Mono does not refresh a binding when the workspace raises a change, so the Calculate
+        ' button's alert is read again on each one.
+        AddHandler mObject.PropertyChanged, Sub(sender, e) CalculateButton.DataBindings("OnAlert").ReadValue()
 
         ' Sets the enabled state once at load; after that the Enabled binding follows
         ' OverrideAmountDue.

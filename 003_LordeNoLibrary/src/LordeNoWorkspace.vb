@@ -1041,7 +1041,7 @@ Public Class LordeNoWorkspace
                         End If
                     Else
                         PrintWorkTime = ""
-                        PrintWorkEndTime = Format(Wrk.TimeEnd.Hour, "00") & Format(Wrk.TimeEnd.Minute, "00")
+                        If Wrk.TimeEnd > Nothing Then PrintWorkEndTime = Format(Wrk.TimeEnd.Hour, "00") & Format(Wrk.TimeEnd.Minute, "00")
                     End If
 
                 Case WorkspaceTypes.Laytime

@@ -1,6 +1,7 @@
 // Stand-in for the TX Text Control word-processing control: export (PDF, RTF, and the same RTF for Word)
-// and printing. Pages are laid out as lines of 10 pt text: a table row is one line with its cells in
-// equal columns; the header (or first page header) tops each page and the footer ends it.
+// and printing. Pages are laid out as lines of 10 pt text: a table row has its cells in equal columns,
+// each cell's text wrapped within its column; the header (or first page header) tops each page and the
+// footer ends it.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -62,23 +63,36 @@ namespace TXTextControl
             {
                 if (o is Table t)
                 {
-                    lines.AddRange(t.R.Select(r => r.Select(c => Plain(d.Text.Substring(c.S, c.L))).ToArray()));
+                    // Each cell wraps within its column; the row takes the lines of its tallest cell.
+                    foreach (var r in t.R)
+                    {
+                        var cells = r.Select(c => Wrap(Plain(d.Text.Substring(c.S, c.L)), Math.Max(1, width / r.Count - 1))).ToList();
+                        for (int k = 0; k < cells.Max(c => c.Count); k++)
+                            lines.Add(cells.Select(c => k < c.Count ? c[k] : "").ToArray());
+                    }
                     continue;
                 }
                 var paras = Regex.Split((string)o, "\r\n|\r|\n");
                 for (int i = 0; i < paras.Length; i++)
                 {
                     if (i > 0 && i == paras.Length - 1 && paras[i].Length == 0) break;
-                    string s = Plain(paras[i]);
-                    do
-                    {
-                        int k = s.Length <= width ? -1 : s.LastIndexOf(' ', width), n = s.Length <= width ? s.Length : k > 0 ? k : width;
-                        lines.Add(new[] { s.Substring(0, n) });
-                        s = s.Substring(n).TrimStart();
-                    } while (s.Length > 0);
+                    lines.AddRange(Wrap(Plain(paras[i]), width).Select(l => new[] { l }));
                 }
             }
             return lines;
+        }
+
+        // A line of text cut at spaces into pieces of about width characters.
+        static List<string> Wrap(string s, int width)
+        {
+            var pieces = new List<string>();
+            do
+            {
+                int k = s.Length <= width ? -1 : s.LastIndexOf(' ', width), n = s.Length <= width ? s.Length : k > 0 ? k : width;
+                pieces.Add(s.Substring(0, n));
+                s = s.Substring(n).TrimStart();
+            } while (s.Length > 0);
+            return pieces;
         }
 
         static void Put(List<(float, float, string)> page, string[] cells, float left, float width, ref float y)

@@ -240,6 +240,12 @@ Public Class ModuleStatementJobTests
 
     Public Shared Sub ExportBody()
         Using host As ModuleHost = NewSof()
+            ' Unsplit, with a remark longer than its column and an activity with no end.
+            host.Statement().SplitTimes = False
+            Dim remark As String = "Pilot on board, tugs Svitzer Mars and Svitzer Thor fast forward and aft, gangway rigged"
+            host.Statement().WorkTimes(0).Remarks = remark
+            Dim open As WorkTime = host.Statement().WorkTimes.AddNew()
+            open.Activity = "Loading commenced" : open.DateStartDisplay = "2024-03-04" : open.TimeStartDisplay = "1000"
             Dim files As New Dictionary(Of String, String)
             For Each kind As String In {"PDF", "DOC", "RTF"}
                 files(kind) = Path.Combine(ModuleHost.DataFolder, "statement." & kind.ToLower)
@@ -252,8 +258,11 @@ Public Class ModuleStatementJobTests
             Dim body() As String = {"STATEMENT OF FACTS", "Vessel arrived", "Pilot on board", "Master: ____"}
             Dim footer() As String = {"Created with Telmevio Master Suite", "MasterLink: " & host.Statement().SoFReportPublicKey.Replace(".", "")}
             Assert.True(footer(1).Length > 12)
+            Dim tbl As Table = Editor(host).Tables.GetItem(32000)
+            Assert.Equal({"To", "09:30", ""}, {1, 2, 3}.Select(Function(r) tbl.Cells.GetItem(r, 3).Text).ToArray())
             Using pdftotext As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & files("PDF") & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
                 Dim text As String = pdftotext.StandardOutput.ReadToEnd()
+                Assert.All(remark.Split(" "c), Sub(word) Assert.Contains(word, text))
                 Assert.All(body.Concat(footer), Sub(part) Assert.Contains(part, text))
             End Using
             For Each kind As String In {"DOC", "RTF"}
