@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Builds and starts SOF Master or Laytime Master under Mono, with the Telmevio server stand-in from
-# stubs/webservices on 127.0.0.1 and the program's .config pointing its addresses there.
+# stubs/webservices on 127.0.0.1 and the program's .config pointing its addresses there, and the PDF
+# printer of stubs/printer.
 #   bash start.sh sof|laytime ["ope:<file>" | "new:<template>"]
 # PORT (default 8085) and DATA (the stand-in's data folder) may be set. Without a DISPLAY the
 # program runs on a virtual one (xvfb-run).
@@ -13,6 +14,7 @@ case "${1:-}" in
 esac
 shift
 dotnet build "$project" -nologo -v q && dotnet build stubs/webservices/webservices.csproj -nologo -v q || exit 1
+bash stubs/printer/setup.sh || echo "No PDF printer could be set up: Print and Page Setup find no printer."
 port=${PORT:-8085}
 data=${DATA:-$HOME/.telmevio-stand-in}
 local="http://127.0.0.1:$port"

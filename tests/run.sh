@@ -7,9 +7,11 @@ need=""
 command -v mono >/dev/null || need="$need mono-complete"
 command -v xvfb-run >/dev/null || need="$need xvfb xauth"
 command -v pdftotext >/dev/null || need="$need poppler-utils"
+[ -e /usr/lib/cups/backend/cups-pdf ] || need="$need cups printer-driver-cups-pdf"
 if [ -n "$need" ]; then
   apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y $need || exit 1
 fi
+bash stubs/printer/setup.sh || exit 1
 export MONO_IOMAP=all
 dotnet build MasterSuite.sln -c Release -nologo -v q || exit 1
 packages=$(dotnet nuget locals global-packages --list | sed "s/^global-packages: //")

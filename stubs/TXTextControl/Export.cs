@@ -43,7 +43,8 @@ namespace TXTextControl
             {
                 pd.PrintPage += (s, e) =>
                 {
-                    foreach (var (x, y, t) in pages[i]) e.Graphics.DrawString(t, font, Brushes.Black, x, y);
+                    // Mono's printer graphics take points, whatever the page unit: 1/100 inch is 0.72 pt.
+                    foreach (var (x, y, t) in pages[i]) e.Graphics.DrawString(t, font, Brushes.Black, x * 0.72f, y * 0.72f);
                     e.HasMorePages = ++i < pages.Count;
                 };
                 pd.Print();

@@ -183,12 +183,17 @@ Public Class ModuleStatementJobTests
     End Sub
 
     <Fact>
-    Public Sub PageSetup_WithoutAPrinter_ShowsItsErrorAndKeepsThePage()
+    Public Sub PageSetup_AnsweredWithLandscape_TurnsTheStatementPage()
         Using host As ModuleHost = NewLaytime()
+            ModuleHost.Answer(Function(f) f.Text = "Page Setup", _
+                Sub(f)
+                    CType(f.Controls.Find("radio_landscape", True)(0), RadioButton).Checked = True
+                    CType(f.Controls.Find("button_ok", True)(0), IButtonControl).PerformClick()
+                End Sub)
             host.Execute("PageSetup")
 
-            Assert.Equal({"Error setting page size or margins."}, ModuleHost.Messages)
-            Assert.Equal(New Size(850, 1100), Editor(host).PageSize)
+            Assert.Empty(ModuleHost.Messages)
+            Assert.Equal(New Size(1100, 850), Editor(host).PageSize)
         End Using
     End Sub
 
@@ -213,25 +218,37 @@ Public Class ModuleStatementJobTests
     End Function
 
     <Fact>
-    Public Sub Print_MergesAndShowsThePrintDialogForTheStatement()
+    Public Sub Print_MergesAndPrintsTheStatementToThePdfPrinter()
         SofMode.Run(AddressOf PrintBody)
     End Sub
 
     Public Shared Sub PrintBody()
+        Dim started As Date = Now.AddSeconds(-1)
         Using host As ModuleHost = NewSof()
-            Dim printed As PrintDialog = Nothing
-            ModuleHost.Answer(Function(f) f.Text = "Print", _
-                Sub(f)
-                    printed = CType(f.GetType.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), PrintDialog)
-                    f.DialogResult = DialogResult.Cancel
-                End Sub)
+            ModuleHost.Answer(Function(f) f.Text = "Print", Sub(f) Descendants(f).OfType(Of System.Windows.Forms.Button).First(Function(b) b.Text = "OK").PerformClick())
             host.Execute("PrintStatement")
-
             Assert.Equal({"Due to recent changes, the statement will be re-merged prior to exporting."}, ModuleHost.Messages)
-            Assert.Equal("Statement", printed.Document.DocumentName)
-            Assert.Equal("Vessel arrived", Editor(host).Tables.GetItem(32000).Cells.GetItem(2, 4).Text)
         End Using
+
+        ' The printer stand-in writes each job as a PDF into the PDF folder of the user's home, a
+        ' little later.
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim text As String = ""
+        For i As Integer = 1 To 60
+            Threading.Thread.Sleep(1000)
+            Dim printed As String = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf").FirstOrDefault(Function(f) File.GetLastWriteTime(f) >= started), Nothing)
+            If printed Is Nothing Then Continue For
+            Using pdftotext As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & printed & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+                text = pdftotext.StandardOutput.ReadToEnd()
+            End Using
+            If text.Contains("Master: ____") Then Exit For
+        Next
+        Assert.All({"STATEMENT OF FACTS", "Vessel arrived", "Pilot on board", "Master: ____"}, Sub(part) Assert.Contains(part, text))
     End Sub
+
+    Private Shared Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
 
     <Fact>
     Public Sub Export_WritesPdfDocAndRtfHoldingTheMergedText()
