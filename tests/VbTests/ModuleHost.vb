@@ -108,7 +108,7 @@ Public NotInheritable Class ModuleHost
             End Sub)
     End Sub
 
-    Private Shared Function AllControls(ByVal parent As Control) As List(Of Control)
+    Friend Shared Function AllControls(ByVal parent As Control) As List(Of Control)
         Dim result As New List(Of Control)
         For Each c As Control In parent.Controls
             result.Add(c)

@@ -225,7 +225,7 @@ Public Class ModuleStatementJobTests
     Public Shared Sub PrintBody()
         Dim started As Date = Now.AddSeconds(-1)
         Using host As ModuleHost = NewSof()
-            ModuleHost.Answer(Function(f) f.Text = "Print", Sub(f) Descendants(f).OfType(Of System.Windows.Forms.Button).First(Function(b) b.Text = "OK").PerformClick())
+            ModuleHost.Answer(Function(f) f.Text = "Print", Sub(f) ModuleHost.AllControls(f).OfType(Of System.Windows.Forms.Button).First(Function(b) b.Text = "OK").PerformClick())
             host.Execute("PrintStatement")
             Assert.Equal({"Due to recent changes, the statement will be re-merged prior to exporting."}, ModuleHost.Messages)
         End Using
@@ -245,10 +245,6 @@ Public Class ModuleStatementJobTests
         Next
         Assert.All({"STATEMENT OF FACTS", "Vessel arrived", "Pilot on board", "Master: ____"}, Sub(part) Assert.Contains(part, text))
     End Sub
-
-    Private Shared Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Descendants(c)))
-    End Function
 
     <Fact>
     Public Sub Export_WritesPdfDocAndRtfHoldingTheMergedText()
