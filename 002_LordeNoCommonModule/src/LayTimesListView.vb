@@ -63,8 +63,9 @@ Public Class LayTimesListView
         WorkTimeBindingSource.DataSource = mView
         LordeNoWorkspaceBindingSource.DataSource = mObject
         ' Mono does not refresh a binding when the workspace raises a change, so the Calculate
-        ' button's alert is read again on each one.
+        ' button's alert and the override box's enabled state are read again on each one.
         AddHandler mObject.PropertyChanged, Sub(sender, e) CalculateButton.DataBindings("OnAlert").ReadValue()
+        AddHandler mObject.PropertyChanged, Sub(sender, e) AmountDueOverrideTextBox.DataBindings("Enabled").ReadValue()
 
         ' Sets the enabled state once at load; after that the Enabled binding follows
         ' OverrideAmountDue.
