@@ -1,7 +1,7 @@
 // Stand-in for the TX Text Control word-processing control: export (PDF, RTF, and the same RTF for Word)
 // and printing. Pages are laid out as lines of 10 pt text: a table row has its cells in equal columns,
-// each cell's text wrapped within its column; the header (or first page header) tops each page and the
-// footer ends it.
+// each cell's text wrapped within its column by the width of the font it is drawn in; the header (or
+// first page header) tops each page and the footer ends it. Print takes the page's orientation.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -35,15 +35,18 @@ namespace TXTextControl
         public void Print(string docName)
         {
             var pd = new PrintDocument { DocumentName = docName };
+            pd.DefaultPageSettings.Landscape = PageSize.Width > PageSize.Height;
             using (var dlg = new PrintDialog { Document = pd, UseEXDialog = true })
                 if (dlg.ShowDialog() != DialogResult.OK) return;
-            var pages = Pages();
+            List<List<(float, float, string)>> pages = null;
             int i = 0;
-            using (var font = new Font(FontFamily.GenericSansSerif, 10f))
+            using (var font = new Font(FontFamily.GenericSansSerif, 10f, GraphicsUnit.Pixel))
             {
                 pd.PrintPage += (s, e) =>
                 {
-                    // Mono's printer graphics take points, whatever the page unit: 1/100 inch is 0.72 pt.
+                    // Mono's printer graphics take points, whatever the page unit: 1/100 inch is 0.72 pt,
+                    // and the font's 10 pixels are 10 pt. The page is laid out in the font it prints with.
+                    pages = pages ?? Pages(t => e.Graphics.MeasureString(t, font).Width / 0.72f);
                     foreach (var (x, y, t) in pages[i]) e.Graphics.DrawString(t, font, Brushes.Black, x * 0.72f, y * 0.72f);
                     e.HasMorePages = ++i < pages.Count;
                 };
@@ -55,8 +58,8 @@ namespace TXTextControl
 
         static string Plain(string s) => Regex.Replace(s, "\r\n|[\r\n\t]", " ").Replace("\uFFFC", "");
 
-        // The lines of a part, text wrapped at about width characters.
-        static List<string[]> PrintLines(Doc d, int width)
+        // The lines of a part, text wrapped within width (1/100 inch) as measure gives a text's width.
+        static List<string[]> PrintLines(Doc d, float width, Func<string, float> measure)
         {
             var lines = new List<string[]>();
             if (d == null) return lines;
@@ -67,7 +70,7 @@ namespace TXTextControl
                     // Each cell wraps within its column; the row takes the lines of its tallest cell.
                     foreach (var r in t.R)
                     {
-                        var cells = r.Select(c => Wrap(Plain(d.Text.Substring(c.S, c.L)), Math.Max(1, width / r.Count - 1))).ToList();
+                        var cells = r.Select(c => Wrap(Plain(d.Text.Substring(c.S, c.L)), width / r.Count - measure("  "), measure)).ToList();
                         for (int k = 0; k < cells.Max(c => c.Count); k++)
                             lines.Add(cells.Select(c => k < c.Count ? c[k] : "").ToArray());
                     }
@@ -77,19 +80,22 @@ namespace TXTextControl
                 for (int i = 0; i < paras.Length; i++)
                 {
                     if (i > 0 && i == paras.Length - 1 && paras[i].Length == 0) break;
-                    lines.AddRange(Wrap(Plain(paras[i]), width).Select(l => new[] { l }));
+                    lines.AddRange(Wrap(Plain(paras[i]), width, measure).Select(l => new[] { l }));
                 }
             }
             return lines;
         }
 
-        // A line of text cut at spaces into pieces of about width characters.
-        static List<string> Wrap(string s, int width)
+        // A line of text cut at spaces into pieces that fit width (a word wider than that is cut).
+        static List<string> Wrap(string s, float width, Func<string, float> measure)
         {
             var pieces = new List<string>();
             do
             {
-                int k = s.Length <= width ? -1 : s.LastIndexOf(' ', width), n = s.Length <= width ? s.Length : k > 0 ? k : width;
+                int n = Math.Min(1, s.Length);
+                while (n < s.Length && measure(s.Substring(0, n + 1)) <= width) n++;
+                int k = n < s.Length ? s.LastIndexOf(' ', n) : -1;
+                if (k > 0) n = k;
                 pieces.Add(s.Substring(0, n));
                 s = s.Substring(n).TrimStart();
             } while (s.Length > 0);
@@ -103,19 +109,18 @@ namespace TXTextControl
         }
 
         // Each page: its strings with their top left corners in 1/100 inch.
-        List<List<(float, float, string)>> Pages()
+        List<List<(float, float, string)>> Pages(Func<string, float> measure)
         {
             var m = PageMargins;
             float width = PageSize.Width - m.Left - m.Right, bottom = PageSize.Height - m.Bottom;
-            int chars = Math.Max(10, (int)(width * 0.72f / 5)); // about 5 pt a character of 10 pt Helvetica
-            var body = PrintLines(Body, chars);
+            var body = PrintLines(Body, width, measure);
             var pages = new List<List<(float, float, string)>>();
             int i = 0;
             do
             {
                 bool first = pages.Count == 0;
-                var head = PrintLines((first ? Part(HeaderFooterType.FirstPageHeader) : null) ?? Part(HeaderFooterType.Header), chars);
-                var foot = PrintLines((first ? Part(HeaderFooterType.FirstPageFooter) : null) ?? Part(HeaderFooterType.Footer), chars);
+                var head = PrintLines((first ? Part(HeaderFooterType.FirstPageHeader) : null) ?? Part(HeaderFooterType.Header), width, measure);
+                var foot = PrintLines((first ? Part(HeaderFooterType.FirstPageFooter) : null) ?? Part(HeaderFooterType.Footer), width, measure);
                 var page = new List<(float, float, string)>();
                 float y = m.Top, fy = bottom - foot.Count * LineHeight, end = foot.Count > 0 ? fy - LineHeight : bottom;
                 foreach (var l in head) Put(page, l, m.Left, width, ref y);
@@ -129,10 +134,17 @@ namespace TXTextControl
 
         static string Inv(FormattableString s) => s.ToString(CultureInfo.InvariantCulture);
 
+        // Helvetica's character widths from ' ' to '~' in 1/1000 of the font size; other characters count as '?'.
+        static readonly int[] Helvetica = {
+            278, 278, 355, 556, 556, 889, 667, 191, 333, 333, 389, 584, 278, 333, 278, 278, 556, 556, 556, 556, 556, 556, 556, 556,
+            556, 556, 278, 278, 584, 584, 584, 556, 1015, 667, 667, 722, 722, 667, 611, 778, 722, 278, 500, 667, 556, 833, 722, 778,
+            667, 778, 722, 667, 611, 722, 667, 944, 667, 667, 611, 278, 278, 278, 469, 556, 333, 556, 556, 500, 556, 556, 278, 556,
+            556, 222, 222, 500, 222, 833, 556, 556, 556, 556, 333, 500, 278, 556, 500, 722, 500, 500, 500, 334, 260, 334, 584 };
+
         // A PDF with the standard Type1 font Helvetica; characters outside its WinAnsi (code page 1252) set print as '?'.
         byte[] Pdf()
         {
-            var pages = Pages();
+            var pages = Pages(t => t.Sum(ch => Helvetica[ch >= ' ' && ch <= '~' ? ch - ' ' : '?' - ' ']) / 100f / 0.72f);
             var sb = new StringBuilder("%PDF-1.4\n");
             var offsets = new List<int>();
             void Obj(string body)

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports LordeNo.CommonModule
 Imports LordeNo.Library
 Imports TXTextControl
@@ -182,15 +183,19 @@ Public Class ModuleStatementJobTests
         End Using
     End Sub
 
+    Private Shared Sub PageSetupLandscape(ByVal host As ModuleHost)
+        ModuleHost.Answer(Function(f) f.Text = "Page Setup", _
+            Sub(f)
+                CType(f.Controls.Find("radio_landscape", True)(0), RadioButton).Checked = True
+                CType(f.Controls.Find("button_ok", True)(0), IButtonControl).PerformClick()
+            End Sub)
+        host.Execute("PageSetup")
+    End Sub
+
     <Fact>
     Public Sub PageSetup_AnsweredWithLandscape_TurnsTheStatementPage()
         Using host As ModuleHost = NewLaytime()
-            ModuleHost.Answer(Function(f) f.Text = "Page Setup", _
-                Sub(f)
-                    CType(f.Controls.Find("radio_landscape", True)(0), RadioButton).Checked = True
-                    CType(f.Controls.Find("button_ok", True)(0), IButtonControl).PerformClick()
-                End Sub)
-            host.Execute("PageSetup")
+            PageSetupLandscape(host)
 
             Assert.Empty(ModuleHost.Messages)
             Assert.Equal(New Size(1100, 850), Editor(host).PageSize)
@@ -224,26 +229,40 @@ Public Class ModuleStatementJobTests
 
     Public Shared Sub PrintBody()
         Dim started As Date = Now.AddSeconds(-1)
+        Dim lines()() As String = {({"Vessel arrived", "Pilot on board"}), ({"Gangway rigged", "Shore watchman"}), ({"Hatches opened", "Holds 1 to 5"}), ({"Loading commenced", "Soya beans"}), ({"Loading stopped", "Rain"}), ({"Loading resumed", "Rain stopped"})}
         Using host As ModuleHost = NewSof()
+            For Each line As String() In lines.Skip(1)
+                Dim wt As WorkTime = host.Statement().WorkTimes.AddNew()
+                wt.Activity = line(0) : wt.Remarks = line(1) : wt.DateStartDisplay = "2024-03-04" : wt.TimeStartDisplay = "1000"
+            Next
+            PageSetupLandscape(host)
             ModuleHost.Answer(Function(f) f.Text = "Print", Sub(f) ModuleHost.AllControls(f).OfType(Of System.Windows.Forms.Button).First(Function(b) b.Text = "OK").PerformClick())
             host.Execute("PrintStatement")
             Assert.Equal({"Due to recent changes, the statement will be re-merged prior to exporting."}, ModuleHost.Messages)
         End Using
 
         ' The printer stand-in writes each job as a PDF into the PDF folder of the user's home, a
-        ' little later.
+        ' little later. pdftotext -bbox gives each page's size and each word's box.
         Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim text As String = ""
         For i As Integer = 1 To 60
             Threading.Thread.Sleep(1000)
             Dim printed As String = If(Directory.Exists(folder), Directory.GetFiles(folder, "*.pdf").FirstOrDefault(Function(f) File.GetLastWriteTime(f) >= started), Nothing)
             If printed Is Nothing Then Continue For
-            Using pdftotext As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & printed & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Using pdftotext As Process = Process.Start(New ProcessStartInfo("pdftotext", "-bbox """ & printed & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
                 text = pdftotext.StandardOutput.ReadToEnd()
             End Using
-            If text.Contains("Master: ____") Then Exit For
+            If text.Contains(">Master:</word>") Then Exit For
         Next
-        Assert.All({"STATEMENT OF FACTS", "Vessel arrived", "Pilot on board", "Master: ____"}, Sub(part) Assert.Contains(part, text))
+        ' One landscape A4 page that holds every word of the statement, and no word running into the next.
+        Assert.Equal({True}, Regex.Matches(text, "<page width=""([\d.]+)"" height=""([\d.]+)""").Cast(Of Match).Select(Function(m) Val(m.Groups(1).Value) > Val(m.Groups(2).Value)))
+        Dim words As List(Of Match) = Regex.Matches(text, "<word xMin=""([\d.]+)"" yMin=""([\d.]+)"" xMax=""([\d.]+)"" yMax=""[\d.]+"">([^<]*)</word>").Cast(Of Match).ToList()
+        Dim wanted As IEnumerable(Of String) = lines.SelectMany(Function(l) l).Concat({"STATEMENT OF FACTS", "Master:"}).SelectMany(Function(l) l.Split(" "c))
+        Assert.All(wanted, Sub(word) Assert.Contains(word, words.Select(Function(w) w.Groups(4).Value)))
+        For Each line As IGrouping(Of String, Match) In words.GroupBy(Function(w) w.Groups(2).Value)
+            Dim across As List(Of Match) = line.OrderBy(Function(w) Val(w.Groups(1).Value)).ToList()
+            Assert.All(Enumerable.Range(1, across.Count - 1), Sub(k) Assert.True(Val(across(k - 1).Groups(3).Value) < Val(across(k).Groups(1).Value), across(k).Groups(4).Value))
+        Next
     End Sub
 
     <Fact>
