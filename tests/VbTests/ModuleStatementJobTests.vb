@@ -254,7 +254,7 @@ Public Class ModuleStatementJobTests
             End Using
             If text.Contains(">Master:</word>") Then Exit For
         Next
-        ' One landscape A4 page that holds every word of the statement, and no word running into the next.
+        ' One landscape page that holds every word of the statement, and no word running into the next.
         Assert.Equal({True}, Regex.Matches(text, "<page width=""([\d.]+)"" height=""([\d.]+)""").Cast(Of Match).Select(Function(m) Val(m.Groups(1).Value) > Val(m.Groups(2).Value)))
         Dim words As List(Of Match) = Regex.Matches(text, "<word xMin=""([\d.]+)"" yMin=""([\d.]+)"" xMax=""([\d.]+)"" yMax=""[\d.]+"">([^<]*)</word>").Cast(Of Match).ToList()
         Dim wanted As IEnumerable(Of String) = lines.SelectMany(Function(l) l).Concat({"STATEMENT OF FACTS", "Master:"}).SelectMany(Function(l) l.Split(" "c))
