@@ -120,7 +120,7 @@ namespace CslaC
             // if temp.Length > 2, more than one `=` operators. Only the = operator is supported in the syntax
             // if temp[0] == "", No Property Name has been provided
             // if temp[1] == "", No Property Value has been provided
-            if (temp.Length != 2 || temp[0] == "" || temp[1] == "")
+            if (temp.Length != 2 || temp[0] == "" || temp[1].Trim() == "")
                 throw new ArgumentException("Filter string must be of the form 'properyName=value'.","Filter");
 
             // Trimming comes after the emptiness check, so a clause like " =1" passes it. It then

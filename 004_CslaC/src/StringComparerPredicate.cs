@@ -43,15 +43,15 @@ namespace CslaC
                 {
                     StringBuilder sb = new StringBuilder();
                     // Only the start is anchored. "ab*" becomes ^ab.* and "a*z" becomes ^a.*z, so
-                    // a value like "azz" also matches the second. Other characters are passed to
-                    // Regex unescaped.
+                    // a value like "azz" also matches the second. Other characters are escaped, so
+                    // they match only themselves.
                     sb.Append("^");
                     foreach (char c in m_value)
                     {
                         if (c == '*' || c == '%')
                             sb.Append(".*");
                         else
-                            sb.Append(c);
+                            sb.Append(Regex.Escape(c.ToString()));
                     }
                     // Wildcard matching ignores case, but the plain comparison without wildcards
                     // is case-sensitive.

@@ -71,6 +71,13 @@ namespace CsTests
             BindingListView<Ship> view = new BindingListView<Ship>(Ships());
             view.Filter = "Name='al*'";
             Assert.Equal(new[] { "Alpha", "Alfa" }, Names(view));
+
+            // Other characters are matched as themselves.
+            ShipList list = Ships();
+            list.Add(new Ship { Name = "Alfa (2)", Start = Day, Rank = 1 });
+            view = new BindingListView<Ship>(list);
+            view.Filter = "Name='alfa (*'";
+            Assert.Equal(new[] { "Alfa (2)" }, Names(view));
         }
 
         [Fact]
