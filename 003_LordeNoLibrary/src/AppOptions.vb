@@ -86,6 +86,7 @@ End Class
     For Each item As Activity In Me
       item.MakeOld()
     Next
+    DeletedList.Clear()
   End Sub
 
   ''' <summary>

@@ -154,7 +154,9 @@ Imports Csla.Validation
       End Try
     End Try
     mActivitys = Activitys.GetActivitys(ds.Activitys)
-    mCommonFields = CommonFields.NewCommonFields()
+    Dim commonFieldsTable As New dsLordeNoDocument.CommonFieldsDataTable
+    commonFieldsTable.Merge(ds.CommonFields)
+    mCommonFields = CommonFields.GetCommonFields(commonFieldsTable)
 
     Dim tbl As dsApplication.MainDataTable = ds.Main
     ' Requires at least one row in Main. An empty table throws here, and any rows after the first

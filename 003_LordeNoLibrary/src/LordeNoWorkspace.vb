@@ -524,6 +524,7 @@ Public Class LordeNoWorkspace
         Dim Minutes As String = ""
         Dim DaysD As Decimal
 
+        Tme = Int((Tme * 1440) + 0.5) / 1440
         DaysD = Int(Tme)
         Days = DaysD.ToString()
         Tme = Tme - Int(Tme)
@@ -553,6 +554,7 @@ Public Class LordeNoWorkspace
             Tme = Math.Abs(Tme)
         End If
 
+        Tme = Int((Tme * 1440) + 0.5) / 1440
         Days = CInt(Int(Tme))
         Tme = Tme - Int(Tme)
         Tme = Int((Tme * 1440) + 0.5)
@@ -656,10 +658,6 @@ Public Class LordeNoWorkspace
                             mWorkTimes.SetFreeTimeEnd(New Date(RoundTicksDownToNearestMinute(CType(WrkTm1.TimeStart.Ticks + ((TimeSlice - Overflow) / WrkTm1.FreeTimePercent), Long))))
                             FreeTimeEndFound = True
                         End If
-                    Else
-                        ' Once the free time end has been placed, FreeTimePercent is set to
-                        ' zero on each later activity reached here.
-                        WrkTm1.FreeTimePercent = 0
                     End If
                     Exit For
                 Next j1
@@ -689,7 +687,7 @@ Public Class LordeNoWorkspace
                             Dim TimeSlice As Decimal = CType((OneGreater.TimeStart.Ticks - CurrentActivity.TimeStart.Ticks) * CurrentActivity.LaytimePercent, Decimal)
 
                             mTimeUsed = mTimeUsed + TimeSlice
-                            If TimeRemaining <= mTimeUsed And Not DemurrageFound Then
+                            If TimeRemaining <= mTimeUsed And Not DemurrageFound And CurrentActivity.LaytimePercent <> 0 Then
                                 Dim Overflow As Decimal = mTimeUsed - TimeRemaining
                                 ' This is the same interpolation as for free time, weighted by
                                 ' LaytimePercent. It marks the moment the laytime allowance
@@ -1543,7 +1541,7 @@ Public Class LordeNoWorkspace
         Next i
 
         'Update FromFormatVersion0To1
-        If mDataFormatVersion = 0 Then Me.UpdateFrom0to1()
+        If response.SofReport.DataFormatVersion = 0 Then Me.UpdateFrom0to1()
 
     End Sub
 

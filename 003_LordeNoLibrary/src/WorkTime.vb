@@ -248,10 +248,10 @@ Partial Public Class WorkTime
     End Property
 
     Private Function ConvertStringToTimespan(ByVal value As String) As TimeSpan
-        ' The first two digits are hours and the last two are minutes. Text that is not a
-        ' number throws on conversion, before these checks run.
+        ' The first two digits are hours and the last two are minutes; one or two digits alone
+        ' are whole hours. Text that is not a number throws on conversion, before these checks run.
         Dim hours As Short = CType(Left(value, 2), Short)
-        Dim minutes As Short = CType(Right(value, 2), Short)
+        Dim minutes As Short = CType(If(value.Length > 2, Right(value, 2), "0"), Short)
 
         If hours < 0 Then
             InvalidDateTimeFormat()

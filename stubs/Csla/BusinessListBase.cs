@@ -24,6 +24,8 @@ namespace Csla
 
         public bool IsChild { get { return _isChild; } }
 
+        protected List<C> DeletedList { get { return _deleted; } }
+
         protected void MarkAsChild() { _isChild = true; }
 
         /// <summary>Dirty when a child is dirty or a saved child was removed.</summary>

@@ -122,6 +122,20 @@ Public Class LibraryFileTests
             Assert.True(again.Activitys.Contains("Bunkering"))
             Assert.Equal("my laytime template", again.LaytimeTemplate)
             Assert.Equal(expected.SoFTemplate, again.SoFTemplate)
+
+            ' Common fields in the user file are read back, and kept by the next save.
+            Dim userFile As String = Path.Combine(mFolder, "Telmevio", "Telmevio Master Suite", "application.xml")
+            Dim data As dsApplication = Utilities.ReadFromApplicationFile(userFile)
+            Dim field As dsApplication.CommonFieldsRow = data.CommonFields.NewCommonFieldsRow()
+            field.FieldName = "Port"
+            field.Value = "Santos"
+            data.CommonFields.AddCommonFieldsRow(field)
+            Utilities.SaveToBinaryFile(data, userFile)
+            Dim withField As LordeNo.Library.Application = LordeNo.Library.Application.GetApplication()
+            Assert.Equal("Santos", withField.CommonFields.GetItem("Port").Value)
+            withField.LaytimeTemplate = "another laytime template"
+            withField.SaveToFile()
+            Assert.Equal("Santos", LordeNo.Library.Application.GetApplication().CommonFields.GetItem("Port").Value)
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", oldConfigHome)
             If writtenHere Then File.Delete(bundled)

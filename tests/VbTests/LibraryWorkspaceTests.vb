@@ -85,6 +85,30 @@ Public Class LibraryWorkspaceTests
     End Sub
 
     <Fact>
+    Public Sub Laytime_FreeTimeRaised_RecalculatesWithTheLinesOwnFreeTimePercents()
+        Dim ws As LordeNoWorkspace = NewLaytime("2024-03-07")
+        Dim loading As WorkTime = FindLine(ws, "Loading commenced")
+        loading.FreeTimePercentDisplay = "100"
+        ws.CalculateDemurrage()
+        ws.FreeTimeHoursDisplay = "18"
+        ws.CalculateDemurrage()
+
+        Assert.Equal(1D, loading.FreeTimePercent)
+        Assert.Equal(New Date(2024, 3, 5, 2, 0, 0), FindLine(ws, "Free Time Ended").TimeStart)
+    End Sub
+
+    <Fact>
+    Public Sub Laytime_NoTimeAllowed_GoesOnDemurrageWhenTheFirstCountingLineStarts()
+        Dim ws As LordeNoWorkspace = NewLaytime("2024-03-07")
+        ws.CargoQuantity = 0
+        ws.CalculateDemurrage()
+
+        ' The first line that counts is the one free time ends with.
+        Assert.Equal(New Date(2024, 3, 4, 14, 0, 0), FindLine(ws, "Vessel on Demurrage").TimeStart)
+        Assert.Equal(2.25D, ws.TimeLost)
+    End Sub
+
+    <Fact>
     Public Sub Laytime_InvalidLine_IsRefused()
         Dim ws As LordeNoWorkspace = NewLaytime("2024-03-07")
         ws.WorkTimes.AddNew()
@@ -129,6 +153,17 @@ Public Class LibraryWorkspaceTests
         Dim rows As DisplayTimes = ws.GetDisplayTimes(False)
         Assert.Equal("Vessel on Demurrage", rows(rows.Count - 2).Activity)
         Assert.Equal("2 06:00", rows(rows.Count - 1).TotalTimeUsed)
+    End Sub
+
+    <Fact>
+    Public Sub TimeEntry_HoursAloneAreOnTheHour()
+        Dim ws As LordeNoWorkspace = LordeNoWorkspace.NewLordeNoWorkspace(LordeNoWorkspace.WorkspaceTypes.SOF, Nothing)
+        Dim wt As WorkTime = AddLine(ws, "2024-03-04", "10", "Shifting", "0")
+        wt.DateEndDisplay = "2024-03-04"
+        wt.TimeEndDisplay = "9"
+
+        Assert.Equal(New Date(2024, 3, 4, 10, 0, 0), wt.TimeStart)
+        Assert.Equal(New Date(2024, 3, 5, 9, 0, 0), wt.TimeEnd)
     End Sub
 
     <Fact>
