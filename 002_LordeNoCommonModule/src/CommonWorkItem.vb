@@ -232,7 +232,7 @@ Public Class CommonWorkItem
                     'Save?
                     Select Case MessageBox.Show("Do you want to save your changes?", "Save changes?", MessageBoxButtons.YesNoCancel)
                         Case DialogResult.Yes
-                            If Not OnSaveWorkspace(False) Then
+                            If Not If(mLordeNoWorkspace.IsTemplate, OnSaveTemplate(False), OnSaveWorkspace(False)) Then
                                 Exit Sub 'Exit if no file is selected
                             End If
                         Case DialogResult.Cancel
@@ -527,7 +527,7 @@ Public Class CommonWorkItem
                 'Save?
                 Select Case MessageBox.Show("Do you want to save your changes?", "Save changes?", MessageBoxButtons.YesNoCancel)
                     Case DialogResult.Yes
-                        If Not OnSaveWorkspace(False) Then
+                        If Not If(mLordeNoWorkspace.IsTemplate, OnSaveTemplate(False), OnSaveWorkspace(False)) Then
                             Exit Sub 'Exit if no file is selected
                         End If
                     Case DialogResult.Cancel
@@ -1658,18 +1658,18 @@ Public Class CommonWorkItem
 
         Builder.Append(Header)
 
-        Dim StartHTMLPos As Integer = Builder.Length
+        Dim StartHTMLPos As Integer = Encoding.UTF8.GetByteCount(Builder.ToString)
         Builder.Append(StartHtml)
 
-        Dim FragmentStart As Object = Builder.Length
+        Dim FragmentStart As Object = Encoding.UTF8.GetByteCount(Builder.ToString)
 
         Builder.Append(HTML)
 
-        Dim FragmentEnd As Integer = Builder.Length
+        Dim FragmentEnd As Integer = Encoding.UTF8.GetByteCount(Builder.ToString)
 
         Builder.Append(EndHTML)
 
-        Dim EndHTMLPos As Integer = Builder.Length
+        Dim EndHTMLPos As Integer = Encoding.UTF8.GetByteCount(Builder.ToString)
 
         'Update the header with the correct information.
         Builder.Replace("<<<<<<<1", String.Format("{0:00000000}", StartHTMLPos))

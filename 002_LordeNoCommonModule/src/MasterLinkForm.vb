@@ -42,8 +42,8 @@ Public Class MasterLinkForm
 
         Try
 
-            Regex.IsMatch(Me.MLTextBox.Text, "^[0-9a-zA-Z]{6}\.\d{1,}$")
-            ' The text is stored exactly as typed, including any surrounding spaces.
+            If Not Regex.IsMatch(Me.MLTextBox.Text, "^[0-9a-zA-Z]{6}\.\d{1,}$") Then Throw New Exception("Invalid MasterLink code format.")
+            ' The text is stored exactly as typed.
             Me.mMasterLink = Me.MLTextBox.Text
             ' No DialogResult is set here. Callers read the entered code through MasterLink.
             Me.Close()

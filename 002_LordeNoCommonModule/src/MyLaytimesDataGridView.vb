@@ -95,7 +95,7 @@ Public Class MyLaytimesDataGridView
     Public Sub Copy() Implements MenuManagers.ISupportsEdit.Copy
         ' SendKeys goes to whichever control has focus, so the grid must be focused when this
         ' runs.
-        SendKeys.Send("^C")
+        SendKeys.Send("^c")
     End Sub
 
     Public Sub Cut() Implements MenuManagers.ISupportsEdit.Cut

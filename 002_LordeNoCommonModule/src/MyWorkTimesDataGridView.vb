@@ -76,7 +76,7 @@ Public Class MyWorkTimesDataGridView
     Public Sub Copy() Implements MenuManagers.ISupportsEdit.Copy
         ' The keystroke goes to whichever control has focus, so the copy applies to the grid only
         ' while it is focused.
-        SendKeys.Send("^C")
+        SendKeys.Send("^c")
     End Sub
 
     Public Sub Cut() Implements MenuManagers.ISupportsEdit.Cut

@@ -55,7 +55,7 @@ Public Class PageSetup
             End If
         Next
 
-        Return myPaperSize
+        Return New System.Drawing.Printing.PaperSize("Document", DocSize.Width, DocSize.Height)
     End Function
 
 End Class

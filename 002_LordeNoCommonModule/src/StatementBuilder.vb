@@ -526,8 +526,7 @@ Public Class StatementBuilder
 
     Private Sub FontColorTsb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FontColorTsb.Click
         Try
-            Me.ColorDialog1.ShowDialog()
-            TextControl1.Selection.ForeColor = Me.ColorDialog1.Color
+            If Me.ColorDialog1.ShowDialog() = DialogResult.OK Then TextControl1.Selection.ForeColor = Me.ColorDialog1.Color
         Catch ex As Exception
             ErrorHandling.DisplayError(ex)
         End Try
@@ -563,6 +562,7 @@ Public Class StatementBuilder
             Dim f As New InsertTableForm
             f.tx = TextControl1
             f.ShowDialog()
+            f.Dispose()
         Catch ex As Exception
             ErrorHandling.DisplayError(ex)
         End Try

@@ -349,6 +349,7 @@ Public Class WorkTimesListView
             ' MaxLengthNumericUpDown is limited to 50..1000, so Convert.ToInt32 always fits.
             mController.WorkItem.CopyWorkTimesToClipboard(mView, IncludeRemarksCheckBox.Checked, Convert.ToInt32(MaxLengthNumericUpDown.Value), ForOfficeCheckBox.Checked)
         Catch ex As Exception
+            ErrorHandling.DisplayError(ex)
         End Try
 
     End Sub

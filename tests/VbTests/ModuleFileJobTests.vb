@@ -195,6 +195,22 @@ Public Class ModuleFileJobTests
             host.Execute("SaveAsWorkspace")
             Assert.Equal(Builder(host).Document, Load(copy).StatementDocument)
             Assert.Equal("Laytime Master - Laytime Template - copy", host.Listener.Titles.Last)
+
+            ' Changes to a template are saved to it when asked, on opening another file and at exit.
+            Dim text As TXTextControl.TextControl = CType(Find(host, "StatementBuilder", "TextControl1"), TXTextControl.TextControl)
+            text.Selection.Text = "Berth 4 "
+            Dim edited As String = Builder(host).Document
+            ModuleHost.AnswerMessage("save your changes", DialogResult.Yes)
+            ModuleHost.AnswerFile(template)
+            host.Execute("OpenWorkspace")
+            Assert.Equal(edited, Load(copy).StatementDocument)
+            Assert.Equal("Laytime Master - Laytime Template - standard", host.Listener.Titles.Last)
+            text.Selection.Text = "Quay 2 "
+            edited = Builder(host).Document
+            ModuleHost.AnswerMessage("save your changes", DialogResult.Yes)
+            host.RequestShutdown()
+            Assert.Equal(edited, Load(template).StatementDocument)
+            Assert.True(host.Listener.ShutDown)
         End Using
     End Sub
 

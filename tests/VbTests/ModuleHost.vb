@@ -201,6 +201,9 @@ Public NotInheritable Class ModuleHost
         Answers.Clear() ' answers given before the host are for the dialogs of its module's start
         Shell.Dispose()
         Application.DoEvents()
+        ' Parts the module let go of are finalized here, not all at once when the test domain unloads.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 End Class
 

@@ -199,6 +199,11 @@ Public Class ModuleStatementJobTests
 
             Assert.Empty(ModuleHost.Messages)
             Assert.Equal(New Size(1100, 850), Editor(host).PageSize)
+
+            ' A page of no paper's size keeps its size.
+            Editor(host).PageSize = New Size(1300, 900)
+            PageSetupLandscape(host)
+            Assert.Equal(New Size(1300, 900), Editor(host).PageSize)
         End Using
     End Sub
 

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports LordeNo.CommonModule
 Imports LordeNo.Library
 Imports Xunit
@@ -101,6 +102,10 @@ Public Class ServerJobTests
                 wt.Activity = a(2)
             Next
             sof.UploadSoFReport()
+            ' Stored in the first data format, whose sort priorities are ticks.
+            Dim report As String = Path.Combine(Server, "reports", sof.SoFReportPublicKey & ".xml")
+            Dim stamp As New Date(2024, 3, 1, 9, 30, 15)
+            IO.File.WriteAllText(report, Regex.Replace(IO.File.ReadAllText(report).Replace(">1</DataFormatVersion>", ">0</DataFormatVersion>"), ">\d+</SortPriority>", ">" & stamp.Ticks & "</SortPriority>"))
 
             host.Execute("NewWorkspace")
             TypeMasterLink(sof.SoFReportPublicKey)
@@ -108,6 +113,17 @@ Public Class ServerJobTests
             Assert.Contains("Data successfully updated.", ModuleHost.Messages)
             Assert.Equal({"08:00 Loading", "12:00 Loading (end)", "14:00 Shifting", "18:00 Shifting (end)"},
                          Lines(host, "LayTimesListView").Select(Function(w) w.TimeStart.ToString("HH:mm ") & w.Activity))
+            Assert.All(Lines(host, "LayTimesListView"), Sub(w) Assert.Equal(DateDiff(DateInterval.Day, New Date(2007, 1, 1), stamp) * 100000 + 34215, w.SortPriority))
+
+            ' A code in another form is refused by the dialog, which stays open.
+            ModuleHost.Answer(Function(f) TypeOf f Is MasterLinkForm,
+                Sub(f)
+                    Find(f, "MLTextBox").Text = "Voyage 12"
+                    f.BeginInvoke(New MethodInvoker(Sub() Click(f, "OKButton")))
+                End Sub)
+            host.Execute("UpdateData")
+            Assert.Contains("Invalid MasterLink code format.", ModuleHost.Messages)
+            Assert.DoesNotContain("The MasterLink code Voyage 12 is unknown.", ModuleHost.Messages)
 
             TypeMasterLink("zzzzzz.999")
             host.Execute("UpdateData")
