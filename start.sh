@@ -9,7 +9,7 @@ set -u
 cd "$(dirname "$0")"
 case "${1:-}" in
   sof) project=005_SOFMaster/src/SOFMaster.vbproj; exe="005_SOFMaster/src/bin/Debug/net48/SOF Master.exe" ;;
-  laytime) project=001_LaytimeMaster/src/LaytimeMaster.csproj; exe="001_LaytimeMaster/src/bin/Debug/net48/Laytime Master.exe" ;;
+  laytime) project=LaytimeMaster/LaytimeMaster.csproj; exe="LaytimeMaster/bin/Debug/net48/Laytime Master.exe" ;;
   *) echo "usage: bash start.sh sof|laytime [\"ope:<file>\"]"; exit 2 ;;
 esac
 shift
