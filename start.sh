@@ -8,7 +8,7 @@
 set -u
 cd "$(dirname "$0")"
 case "${1:-}" in
-  sof) project=005_SOFMaster/src/SOFMaster.vbproj; exe="005_SOFMaster/src/bin/Debug/net48/SOF Master.exe" ;;
+  sof) project=SOFMaster/SOFMaster.vbproj; exe="SOFMaster/bin/Debug/net48/SOF Master.exe" ;;
   laytime) project=LaytimeMaster/LaytimeMaster.csproj; exe="LaytimeMaster/bin/Debug/net48/Laytime Master.exe" ;;
   *) echo "usage: bash start.sh sof|laytime [\"ope:<file>\"]"; exit 2 ;;
 esac
