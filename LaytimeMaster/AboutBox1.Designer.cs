@@ -1,13 +1,10 @@
 namespace LaytimeMaster 
 {
-	using Microsoft.VisualBasic;
-	using Microsoft.VisualBasic.CompilerServices;
 	using System;
 	using System.Diagnostics;
 	using System.Drawing;
 	using System.Resources;
 	using System.Windows.Forms;
-	[Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
 	public sealed partial class AboutBox1 : System.Windows.Forms.Form
 	{
 	
@@ -51,7 +48,7 @@ namespace LaytimeMaster
 			this.LabelVersion = new Label();
 			this.LabelProductName = new Label();
 			this.OKButton = new Button();
-			this._PictureBox1 = new PictureBox();
+			this.PictureBox1 = new PictureBox();
 			((System.ComponentModel.ISupportInitialize)this.PictureBox1).BeginInit();
 			this.SuspendLayout();
 			//
@@ -106,7 +103,7 @@ namespace LaytimeMaster
 			//LabelProductName
 			//
 			this.LabelProductName.AutoSize = true;
-			this.LabelProductName.Font = new Font("Microsoft Sans Serif", 8.25F, FontStyle.Bold, GraphicsUnit.Point, Conversions.ToByte("0"));
+			this.LabelProductName.Font = new Font("Microsoft Sans Serif", 8.25F, FontStyle.Bold, GraphicsUnit.Point, ((byte)(0)));
 			this.LabelProductName.Location = new Point(145, 25);
 			this.LabelProductName.Margin = new Padding(6, 0, 3, 0);
 			this.LabelProductName.MaximumSize = new Size(0, 17);
@@ -128,19 +125,19 @@ namespace LaytimeMaster
 			//
 			//PictureBox1
 			//
-			this._PictureBox1.Image = ((System.Drawing.Image)(resources.GetObject("PictureBox1.Image")));
-			this._PictureBox1.Location = new Point(12, 25);
-			this._PictureBox1.Name = "PictureBox1";
-			this._PictureBox1.Size = new Size(124, 169);
-			this._PictureBox1.TabIndex = 14;
-			this._PictureBox1.TabStop = false;
+			this.PictureBox1.Image = ((System.Drawing.Image)(resources.GetObject("PictureBox1.Image")));
+			this.PictureBox1.Location = new Point(12, 25);
+			this.PictureBox1.Name = "PictureBox1";
+			this.PictureBox1.Size = new Size(124, 169);
+			this.PictureBox1.TabIndex = 14;
+			this.PictureBox1.TabStop = false;
 			//
 			//AboutBox1
 			//
 			this.AutoScaleDimensions = new SizeF(6.0F, 13.0F);
 			this.AutoScaleMode = AutoScaleMode.Font;
 			this.ClientSize = new Size(594, 228);
-			this.Controls.Add(this._PictureBox1);
+			this.Controls.Add(this.PictureBox1);
 			this.Controls.Add(this.Description2Label);
 			this.Controls.Add(this.DescriptionLabel);
 			this.Controls.Add(this.TrademarkLabel);
@@ -160,85 +157,13 @@ namespace LaytimeMaster
 			this.ResumeLayout(false);
 			this.PerformLayout();
 		}
-		private Label _Description2Label;
-	
-		internal Label Description2Label
-		{
-			[System.Diagnostics.DebuggerNonUserCode()]
-			get { return this._Description2Label; }
-			[System.Diagnostics.DebuggerNonUserCode()]
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-			set { this._Description2Label = value; }
-		}
-		private Label _DescriptionLabel;
-	
-		internal Label DescriptionLabel
-		{
-			[System.Diagnostics.DebuggerNonUserCode()]
-			get { return this._DescriptionLabel; }
-			[System.Diagnostics.DebuggerNonUserCode()]
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-			set { this._DescriptionLabel = value; }
-		}
-		private Label _TrademarkLabel;
-	
-		internal Label TrademarkLabel
-		{
-			[System.Diagnostics.DebuggerNonUserCode()]
-			get { return this._TrademarkLabel; }
-			[System.Diagnostics.DebuggerNonUserCode()]
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-			set { this._TrademarkLabel = value; }
-		}
-		private Label _CopyrightLabel;
-	
-		internal Label CopyrightLabel
-		{
-			[System.Diagnostics.DebuggerNonUserCode()]
-			get { return this._CopyrightLabel; }
-			[System.Diagnostics.DebuggerNonUserCode()]
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-			set { this._CopyrightLabel = value; }
-		}
-		private Label _LabelVersion;
-	
-		internal Label LabelVersion
-		{
-			[System.Diagnostics.DebuggerNonUserCode()]
-			get { return this._LabelVersion; }
-			[System.Diagnostics.DebuggerNonUserCode()]
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-			set { this._LabelVersion = value; }
-		}
-		private Label _LabelProductName;
-	
-		internal Label LabelProductName
-		{
-			[System.Diagnostics.DebuggerNonUserCode()]
-			get { return this._LabelProductName; }
-			[System.Diagnostics.DebuggerNonUserCode()]
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-			set { this._LabelProductName = value; }
-		}
-		private Button _OKButton;
-	
-		internal Button OKButton
-		{
-			[System.Diagnostics.DebuggerNonUserCode()]
-			get { return this._OKButton; }
-			[System.Diagnostics.DebuggerNonUserCode()]
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-			set { this._OKButton = value; }
-		}
-		private PictureBox _PictureBox1;
-	
-		internal PictureBox PictureBox1
-		{
-			[System.Diagnostics.DebuggerNonUserCode()]
-			get { return this._PictureBox1; }
-			[System.Diagnostics.DebuggerNonUserCode()]
-			[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-			set { this._PictureBox1 = value; }
-		}
+		internal Label Description2Label;
+		internal Label DescriptionLabel;
+		internal Label TrademarkLabel;
+		internal Label CopyrightLabel;
+		internal Label LabelVersion;
+		internal Label LabelProductName;
+		internal Button OKButton;
+		internal PictureBox PictureBox1;
 	}
 }

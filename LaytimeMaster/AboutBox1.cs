@@ -1,4 +1,3 @@
-using Microsoft.VisualBasic;
 using LaytimeMaster.My;
 using System;
 using System.Windows.Forms;

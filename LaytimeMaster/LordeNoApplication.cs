@@ -54,8 +54,7 @@ namespace LaytimeMaster
 
         private string BuildExceptionString(System.Exception exception)
         {
-            string exceptionString = System.String.Empty;
-            exceptionString += exception.Message + System.Environment.NewLine + exception.StackTrace;
+            string exceptionString = exception.Message + System.Environment.NewLine + exception.StackTrace;
             while (exception.InnerException != null)
             {
                 exceptionString += this.BuildInnerExceptionString(exception.InnerException);
@@ -66,9 +65,7 @@ namespace LaytimeMaster
 
         private string BuildInnerExceptionString(System.Exception innerException)
         {
-            string exceptionString = System.String.Empty;
-            exceptionString = exceptionString + System.Environment.NewLine + " InnerException " + System.Environment.NewLine + innerException.Message + System.Environment.NewLine + innerException.StackTrace;
-            return exceptionString;
+            return System.Environment.NewLine + " InnerException " + System.Environment.NewLine + innerException.Message + System.Environment.NewLine + innerException.StackTrace;
         }
     }
 }
