@@ -103,8 +103,7 @@ namespace CslaC
                 string[] array = reg.Split(m_filterString);
                 foreach (string s in array)
                 {
-                    Predicate<object> tempPredicate = GetPredicate(s);
-                    m_predicates.Add(tempPredicate);
+                    m_predicates.Add(GetPredicate(s));
                 }
             }
         }
@@ -279,14 +278,12 @@ namespace CslaC
         {
             string result = string.Empty;
             Regex reGex = new Regex(@"regex\s*\(\s*\""([^""]*)\""\s*\)", RegexOptions.IgnoreCase);
-            bool isRegExpression = reGex.IsMatch(input);
-            if (isRegExpression)
+            if (reGex.IsMatch(input))
             {
                 Match m = reGex.Match(input);
                 if (m != null && m.Groups.Count > 1)
                 {
-                    Group g = m.Groups[1];
-                    result = g.Value;
+                    result = m.Groups[1].Value;
                 }
             }
             return result;
