@@ -139,7 +139,7 @@ Imports Csla.Validation
   ''' </summary>
   Private Sub New()
     Dim errorDetected As Boolean
-    Dim ds As dsApplication = New dsApplication()
+    Dim ds As dsApplication
     errorDetected = False
     Try
       ds = Utilities.ReadFromApplicationFile(mApplicationFilename)
@@ -178,8 +178,7 @@ Imports Csla.Validation
   End Sub
 
   Public Shared Function GetApplication() As Application
-    Dim App As Application = New Application()
-    Return App
+    Return New Application()
   End Function
 
 #End Region
@@ -192,41 +191,41 @@ Imports Csla.Validation
     If Not IsDirty OrElse Not IsValid Then Exit Sub
     ' A fresh DataSet every time, so the file is fully rewritten with one Main row and the current
     ' list contents.
-    Dim applicationTable As dsApplication = New dsApplication
+    Dim applicationData As dsApplication = New dsApplication
 
-    Dim applicationRow As dsApplication.MainRow = applicationTable.Main.NewMainRow()
+    Dim applicationRow As dsApplication.MainRow = applicationData.Main.NewMainRow()
     applicationRow.EmailAddress = mEmailAddress
     applicationRow.Password = mPassword
     applicationRow.SoFTemplate = mSoFTemplate
     applicationRow.LaytimeTemplate = mLaytimeTemplate
-    applicationTable.Main.AddMainRow(applicationRow)
+    applicationData.Main.AddMainRow(applicationRow)
 
     Dim cmnFld As CommonField
     Dim cmnFldRow As dsApplication.CommonFieldsRow
     For Each cmnFld In mCommonFields
-      cmnFldRow = applicationTable.CommonFields.NewCommonFieldsRow
+      cmnFldRow = applicationData.CommonFields.NewCommonFieldsRow
       cmnFldRow.FieldName = cmnFld.FieldName
       cmnFldRow.Value = cmnFld.Value
-      applicationTable.CommonFields.AddCommonFieldsRow(cmnFldRow)
+      applicationData.CommonFields.AddCommonFieldsRow(cmnFldRow)
     Next
 
     Dim ao As AppOption
     Dim aoRow As dsApplication.AppOptionsRow
     For Each ao In mOptions
-      aoRow = applicationTable.AppOptions.NewAppOptionsRow
+      aoRow = applicationData.AppOptions.NewAppOptionsRow
       aoRow.Name = ao.Name
       aoRow.Value = ao.Value
-      applicationTable.AppOptions.AddAppOptionsRow(aoRow)
+      applicationData.AppOptions.AddAppOptionsRow(aoRow)
     Next
 
     Dim act As Activity
     Dim actRow As dsApplication.ActivitysRow
     For Each act In mActivitys
-      actRow = applicationTable.Activitys.NewActivitysRow
+      actRow = applicationData.Activitys.NewActivitysRow
       actRow.Activity = act.Activity
-      applicationTable.Activitys.AddActivitysRow(actRow)
+      applicationData.Activitys.AddActivitysRow(actRow)
     Next
-    Utilities.SaveToBinaryFile(applicationTable, mApplicationFilename)
+    Utilities.SaveToBinaryFile(applicationData, mApplicationFilename)
     ' The dirty flags are cleared only after the write. If SaveToBinaryFile throws, everything
     ' stays dirty and can be saved again.
     mOptions.MakeOld()

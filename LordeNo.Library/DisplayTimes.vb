@@ -81,7 +81,7 @@ Partial Public Class DisplayTime
     Get
       If mStartDate.IsEmpty Then Return ""
       ' Enum name, e.g. "Tuesday"; it does not follow the current culture. An empty date gives "".
-      Return CType(mStartDate.Date.DayOfWeek, System.DayOfWeek).ToString
+      Return mStartDate.Date.DayOfWeek.ToString
     End Get
   End Property
 

@@ -386,18 +386,18 @@ Public Class LordeNoWorkspace
             End If
         End Get
         Set(ByVal Value As String)
-            Dim Splitals() As String
+            Dim Parts() As String
 
             If Value = "" Then
                 ' Nothing is Date.MinValue here, which means no override. CalculateDemurrage
                 ' applies an override only when it is later than that.
                 mFreeTimeEndOverride = Nothing
             Else
-                Splitals = Split(Value, " ", 2)
+                Parts = Split(Value, " ", 2)
                 ' The text must be "date time", with the time as HH:mm or HHmm; only the first
                 ' two and last two characters of the time are used. A value with no space
                 ' throws. Date text is read and written with the current culture.
-                mFreeTimeEndOverride = CType(Splitals(0) & " " & Strings.Left(Splitals(1), 2) & ":" & Strings.Right(Splitals(1), 2), Date)
+                mFreeTimeEndOverride = CType(Parts(0) & " " & Strings.Left(Parts(1), 2) & ":" & Strings.Right(Parts(1), 2), Date)
             End If
             ' This raises a change and requires recalculation even when the value is
             ' unchanged.
@@ -415,13 +415,13 @@ Public Class LordeNoWorkspace
             End If
         End Get
         Set(ByVal Value As String)
-            Dim Splitals() As String
+            Dim Parts() As String
 
             If Value = "" Then
                 mVesselOnDemurrageOverride = Nothing
             Else
-                Splitals = Split(Value, " ", 2)
-                mVesselOnDemurrageOverride = CType(Splitals(0) & " " & Strings.Left(Splitals(1), 2) & ":" & Strings.Right(Splitals(1), 2), Date)
+                Parts = Split(Value, " ", 2)
+                mVesselOnDemurrageOverride = CType(Parts(0) & " " & Strings.Left(Parts(1), 2) & ":" & Strings.Right(Parts(1), 2), Date)
             End If
             PropertyHasChanged("VesselOnDemurrageOverride")
             RecalculateNeeded = True
@@ -615,35 +615,33 @@ Public Class LordeNoWorkspace
         Dim FreeTimeRemaining As Decimal = CType(mFreeTimeAllowed * 864000000000.0, Decimal)
         Dim i As Integer
         Dim j As Integer
-        Dim k As Integer
-        Dim Cast As BindingListView(Of WorkTime)
+        Dim SortedTimes As BindingListView(Of WorkTime)
         Dim TimeRemaining As Decimal = CType(mTimeAllowed * 864000000000.0, Decimal)
         i = 0
         j = 0
-        k = 0
 
         ' This pass is skipped when a free time end override is already set or no free time is
         ' allowed.
         If FreeTimeRemaining > 0 AndAlso Not FreeTimeEndFound Then
-            Cast = New BindingListView(Of WorkTime)(mWorkTimes)
-            Cast.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
+            SortedTimes = New BindingListView(Of WorkTime)(mWorkTimes)
+            SortedTimes.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
             Dim WrkTm1 As WorkTime
             Dim j1 As Integer
 
 
             Dim WrkTm2 As WorkTime
 
-            For i = 0 To Cast.Count - 1
-                WrkTm1 = CType(Cast(i), WorkTime)
+            For i = 0 To SortedTimes.Count - 1
+                WrkTm1 = SortedTimes(i)
                 WrkTm2 = Nothing
 
                 ' This inner loop always leaves on its first pass because of the Exit For
                 ' below. Each activity's slice therefore runs from its own start to the start
                 ' of the next entry in sort order, and the last entry adds nothing.
-                For j1 = i + 1 To Cast.Count - 1
-                    WrkTm2 = CType(Cast(j1), WorkTime)
+                For j1 = i + 1 To SortedTimes.Count - 1
+                    WrkTm2 = SortedTimes(j1)
                     If Not FreeTimeEndFound Then
-                        Dim TimeSlice As Decimal = CType((WrkTm2.TimeStart.Ticks - WrkTm1.TimeStart.Ticks) * WrkTm1.FreeTimePercent, Decimal)
+                        Dim TimeSlice As Decimal = (WrkTm2.TimeStart.Ticks - WrkTm1.TimeStart.Ticks) * WrkTm1.FreeTimePercent
 
                         mFreeTimeUsed = mFreeTimeUsed + TimeSlice
                         If FreeTimeRemaining <= mFreeTimeUsed Then
@@ -665,26 +663,26 @@ Public Class LordeNoWorkspace
         End If
 
 
-        Cast = New BindingListView(Of WorkTime)(mWorkTimes)
-        Cast.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
+        SortedTimes = New BindingListView(Of WorkTime)(mWorkTimes)
+        SortedTimes.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
 
         Dim OneGreater As WorkTime
         Dim CurrentActivity As WorkTime
         Dim i2 As Integer
         Dim j2 As Integer
-        For i2 = 0 To Cast.Count - 1
-            CurrentActivity = Cast(i2)
+        For i2 = 0 To SortedTimes.Count - 1
+            CurrentActivity = SortedTimes(i2)
             OneGreater = Nothing
 
             If CurrentActivity.OnStatement Then
                 ' Only on-statement entries count. The slice runs to the next on-statement
                 ' entry, so off-statement entries in between do not end it.
-                For j2 = i2 + 1 To Cast.Count - 1
-                    OneGreater = Cast(j2)
+                For j2 = i2 + 1 To SortedTimes.Count - 1
+                    OneGreater = SortedTimes(j2)
 
                     If OneGreater.OnStatement Then
                         If Not DemurrageFound Then
-                            Dim TimeSlice As Decimal = CType((OneGreater.TimeStart.Ticks - CurrentActivity.TimeStart.Ticks) * CurrentActivity.LaytimePercent, Decimal)
+                            Dim TimeSlice As Decimal = (OneGreater.TimeStart.Ticks - CurrentActivity.TimeStart.Ticks) * CurrentActivity.LaytimePercent
 
                             mTimeUsed = mTimeUsed + TimeSlice
                             If TimeRemaining <= mTimeUsed And Not DemurrageFound And CurrentActivity.LaytimePercent <> 0 Then
@@ -705,28 +703,28 @@ Public Class LordeNoWorkspace
         ' The pass above stops adding once demurrage is found. The total is therefore reset
         ' here, and the pass below sums the whole statement.
         mTimeUsed = Nothing
-        Cast = New BindingListView(Of WorkTime)(mWorkTimes)
-        Cast.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
+        SortedTimes = New BindingListView(Of WorkTime)(mWorkTimes)
+        SortedTimes.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
 
         Dim TimeSliceReal As Int64
 
-        Dim OneLess2 As WorkTime
+        Dim OneGreater2 As WorkTime
         Dim CurrentActivity2 As WorkTime
-        For i = 0 To Cast.Count - 1
+        For i = 0 To SortedTimes.Count - 1
             TimeSliceReal = 0
-            CurrentActivity2 = CType(Cast(i), WorkTime)
-            OneLess2 = Nothing
+            CurrentActivity2 = SortedTimes(i)
+            OneGreater2 = Nothing
 
             If CurrentActivity2.OnStatement Then
-                For j = i + 1 To Cast.Count - 1
-                    OneLess2 = CType(Cast(j), WorkTime)
+                For j = i + 1 To SortedTimes.Count - 1
+                    OneGreater2 = SortedTimes(j)
 
-                    If OneLess2.OnStatement Then
-                        CurrentActivity2.StatementEndTime = OneLess2.TimeStart
+                    If OneGreater2.OnStatement Then
+                        CurrentActivity2.StatementEndTime = OneGreater2.TimeStart
                         ' The product is converted to Int64 ticks before it is added, so each
                         ' slice is a whole number of ticks. TimeUsed and RunningTimeUsed are
                         ' then stored in days.
-                        TimeSliceReal = CType((OneLess2.TimeStart.Ticks - CurrentActivity2.TimeStart.Ticks) * CurrentActivity2.LaytimePercent, Int64)
+                        TimeSliceReal = CType((OneGreater2.TimeStart.Ticks - CurrentActivity2.TimeStart.Ticks) * CurrentActivity2.LaytimePercent, Int64)
                         mTimeUsed = mTimeUsed + TimeSliceReal
                         CurrentActivity2.TimeUsed = CType(TimeSliceReal / 864000000000.0, Decimal)
                         CurrentActivity2.RunningTimeUsed = CType(mTimeUsed / 864000000000.0, Decimal)
@@ -734,10 +732,10 @@ Public Class LordeNoWorkspace
                     End If
                 Next j
 
-                ' j equals Cast.Count only when no later on-statement entry was found,
+                ' j equals SortedTimes.Count only when no later on-statement entry was found,
                 ' including when this is the last entry. That makes this the last activity on
                 ' the statement, where the laytime clock stops at its start.
-                If j = Cast.Count Then
+                If j = SortedTimes.Count Then
                     CurrentActivity2.StatementEndTime = CurrentActivity2.TimeStart
                     CurrentActivity2.TimeUsed = 0
                     CurrentActivity2.RunningTimeUsed = CType(mTimeUsed / 864000000000.0, Decimal)
@@ -778,13 +776,11 @@ Public Class LordeNoWorkspace
     End Sub
 
     Private Function RoundTicksDownToNearestMinute(ByVal ticks As Long) As Long
-        Dim MyDate As Date = New Date(ticks)
         ' 600,000,000 ticks make one minute, so this drops the seconds and fractions. Example:
         ' 08:05:42.7 becomes 08:05:00.
-        Dim TicksToRemove As Long = ticks Mod (600000000)
-        Dim TicksAdjusted As Long = ticks - TicksToRemove
+        Dim TicksToRemove As Long = ticks Mod TimeSpan.TicksPerMinute
 
-        Return TicksAdjusted
+        Return ticks - TicksToRemove
     End Function
 
 
@@ -927,7 +923,6 @@ Public Class LordeNoWorkspace
                 For Each Wrk As WorkTime In mWorkTimes
                     If Wrk.OnStatement Then
                         If Wrk.TimeStart.Date = Wrk.StatementEndTime.Date OrElse Not Me.mSplitTimes Then
-                            Dim WorkCopy As WorkTime = Wrk.Clone
                             ' Unsplit rows are the original WorkTime objects, so the TimeUsed,
                             ' RunningTimeUsed and TimeRemaining written in the display loop
                             ' land on mWorkTimes entries. Split rows are clones.
@@ -966,9 +961,9 @@ Public Class LordeNoWorkspace
 
         mDisplayTimes = LordeNo.Library.DisplayTimes.NewDisplayTimes()
 
-        Dim Cast As BindingListView(Of WorkTime)
-        Cast = New BindingListView(Of WorkTime)(mDailyTimes)
-        Cast.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
+        Dim SortedTimes As BindingListView(Of WorkTime)
+        SortedTimes = New BindingListView(Of WorkTime)(mDailyTimes)
+        SortedTimes.Sort = "TimeStart ASC, TimeEnd ASC, SortPriority ASC"
 
         Dim PrintWorkDate As String = ""
         Dim PrintWorkDay As String = ""
@@ -987,12 +982,11 @@ Public Class LordeNoWorkspace
 
         Dim TimeUsed As Decimal = 0
         Dim TimeSlice As Decimal
-        Dim FreeTimeRemaining As Decimal
 
 
-        For i As Integer = 0 To Cast.Count - 1
+        For i As Integer = 0 To SortedTimes.Count - 1
 
-            Dim Wrk As WorkTime = CType(Cast(i), WorkTime)
+            Dim Wrk As WorkTime = SortedTimes(i)
 
             If mSplitTimes Then
                 ' With split times, the date and day show only on the first row of each date.
@@ -1054,12 +1048,11 @@ Public Class LordeNoWorkspace
                     TimeUsed = TimeUsed + TimeSlice
                     Wrk.TimeUsed = TimeSlice
                     Wrk.RunningTimeUsed = TimeUsed
-                    FreeTimeRemaining = mTimeAllowed - TimeUsed
-                    Wrk.TimeRemaining = FreeTimeRemaining
+                    Wrk.TimeRemaining = mTimeAllowed - TimeUsed
 
                     ' The last row gets no end time because the laytime clock stops at its
                     ' start.
-                    If i < Cast.Count - 1 Then
+                    If i < SortedTimes.Count - 1 Then
                         If mSplitTimes Then
                             If Wrk.StatementEndTime.Date > Wrk.TimeStart.Date Then
                                 PrintWorkTime = PrintWorkTime & "-2400"

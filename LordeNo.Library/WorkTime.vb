@@ -266,8 +266,7 @@ Partial Public Class WorkTime
         If minutes < 0 OrElse minutes > 59 Then
             InvalidDateTimeFormat()
         End If
-        Dim timespan As TimeSpan = New TimeSpan(CInt(hours), CInt(minutes), 0)
-        Return timespan
+        Return New TimeSpan(hours, minutes, 0)
     End Function
 
     Private Sub InvalidDateTimeFormat()
@@ -363,8 +362,7 @@ Partial Public Class WorkTime
         Set(ByVal Value As String)
             ' Entered as a whole percent: "50" stores 0.5, the 0 to 1 range the percent rules
             ' check.
-            Dim tmpValue As Decimal = Value / 100
-            LaytimePercent = tmpValue
+            LaytimePercent = Value / 100
         End Set
     End Property
 
@@ -385,8 +383,7 @@ Partial Public Class WorkTime
         End Get
         Set(ByVal Value As String)
             ' Same conversion as LaytimePercentDisplay: "25" stores 0.25.
-            Dim tmpValue As Decimal = Value / 100
-            FreeTimePercent = tmpValue
+            FreeTimePercent = Value / 100
         End Set
     End Property
 
