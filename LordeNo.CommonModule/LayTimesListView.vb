@@ -92,7 +92,7 @@ Public Class LayTimesListView
 #Region " Local Procedures "
     Private Sub SetRowObject(ByVal row As DataGridViewRow)
         ' Stores the row's WorkTime in a shared field that CellLeave reads right after.
-        mRowObj = CType(CType(row, DataGridViewRow).DataBoundItem, WorkTime)
+        mRowObj = CType(row.DataBoundItem, WorkTime)
     End Sub
     Private Function AddNewRow(Optional ByVal Insert As Boolean = False) As WorkTime
         Dim lastRow As WorkTime
@@ -289,8 +289,8 @@ Public Class LayTimesListView
                     ' The list is rebuilt each time editing starts, so text added on CellLeave
                     ' shows up in the suggestions.
                     Dim DataCollection As AutoCompleteStringCollection = New AutoCompleteStringCollection()
-                    For Each ActivityString As Activity In mActivitys
-                        DataCollection.Add(ActivityString.Activity)
+                    For Each ActivityItem As Activity In mActivitys
+                        DataCollection.Add(ActivityItem.Activity)
                     Next
                     tb.AutoCompleteCustomSource = DataCollection
                 End If
@@ -310,7 +310,7 @@ Public Class LayTimesListView
                     SetRowObject(WorkTimeDataGridView.Rows(e.RowIndex))
                     ' If Add throws, the event is not raised and the error is swallowed, so
                     ' leaving the cell never fails here.
-                    Dim addObj As Activity = mActivitys.Add(mRowObj.Activity)
+                    mActivitys.Add(mRowObj.Activity)
                     OnActivityAdded(mRowObj.Activity)
                 Catch ex As Exception
                     'ignore any errors
@@ -319,7 +319,7 @@ Public Class LayTimesListView
             If e.ColumnIndex = WorkTimeDataGridView.Columns("StatementText").Index Then
                 Try
                     SetRowObject(WorkTimeDataGridView.Rows(e.RowIndex))
-                    Dim addObj As Activity = mActivitys.Add(mRowObj.StatementText)
+                    mActivitys.Add(mRowObj.StatementText)
                     OnActivityAdded(mRowObj.StatementText)
                 Catch ex As Exception
                     'ignore any errors

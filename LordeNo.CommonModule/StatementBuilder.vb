@@ -734,7 +734,7 @@ Public Class StatementBuilder
     Private Sub AddSFMFooter(ByVal ShowMasterLink As Boolean)
         Dim hf As TXTextControl.HeaderFooter
         Dim fld As TXTextControl.TextField
-        Dim enum2 As System.Collections.IEnumerator
+        Dim fieldEnumerator As System.Collections.IEnumerator
         hf = TextControl1.HeadersAndFooters.GetItem(TXTextControl.HeaderFooterType.FirstPageFooter)
         If hf Is Nothing Then
             hf = TextControl1.HeadersAndFooters.GetItem(TXTextControl.HeaderFooterType.Footer)
@@ -753,9 +753,9 @@ Public Class StatementBuilder
             sofFooterStart = fld.Start - 1
         End If
 
-        enum2 = hf.TextFields.GetEnumerator
-        While enum2.MoveNext()
-            fld = enum2.Current
+        fieldEnumerator = hf.TextFields.GetEnumerator
+        While fieldEnumerator.MoveNext()
+            fld = fieldEnumerator.Current
             ' Also removes any field left blank or set to "NOT FOUND" by PopulateField, so
             ' unresolved merge fields never print in the footer.
             If fld.Start > sofFooterStart OrElse fld.Text = "NOT FOUND" OrElse Len(Trim(fld.Text)) = 0 Then

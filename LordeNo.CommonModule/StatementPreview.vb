@@ -2,7 +2,6 @@ Imports LordeNo.Library
 Imports LordeNo.WinLibrary
 Imports TXTextControl
 Imports Microsoft.VisualBasic
-Imports SmartEditMenu
 Imports Microsoft.Practices.ObjectBuilder
 
 Public Class StatementPreview

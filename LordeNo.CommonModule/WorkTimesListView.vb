@@ -87,7 +87,7 @@ Public Class WorkTimesListView
     ''' </summary>
     Private Function AddNewRow(Optional ByVal Insert As Boolean = False) As WorkTime
         Dim tempWt As WorkTime
-        Dim newwt As WorkTime = CType(mView.AddNew, WorkTime)
+        Dim newwt As WorkTime = mView.AddNew
         ' The new row is the only row, so it starts today at "0000".
         If WorkTimeDataGridView.Rows.Count <= 1 Then
             newwt.DateStartDisplay = Today.ToShortDateString
@@ -219,8 +219,8 @@ Public Class WorkTimesListView
                 _textBox.AutoCompleteSource = AutoCompleteSource.CustomSource
                 Dim _AutoCompleteSource As New AutoCompleteStringCollection()
 
-                For Each _activy As Activity In mActivitys
-                    _AutoCompleteSource.Add(_activy.Activity)
+                For Each _activity As Activity In mActivitys
+                    _AutoCompleteSource.Add(_activity.Activity)
                 Next
                 _textBox.AutoCompleteCustomSource = _AutoCompleteSource
             End If
@@ -240,7 +240,7 @@ Public Class WorkTimesListView
                 'the user has completed an activity in this row, so add it to activitys list, if it's not there already
                 Try
                     SetRowObject(Me.WorkTimeDataGridView.Rows(e.RowIndex))
-                    Dim tmpactivity As Activity = mActivitys.Add(mRowObj.Activity)
+                    mActivitys.Add(mRowObj.Activity)
                     OnActivityAdded(mRowObj.Activity)
                 Catch ex As Exception
                     'user probably hasn't entered an activity yet
@@ -314,13 +314,13 @@ Public Class WorkTimesListView
             'insert new row after selected row 
             Dim newrow As WorkTime = AddNewRow(True)
             'now - move to row just created 
-            Dim returnval As DataGridViewRow = Nothing
+            Dim currWorkTimeRow As DataGridViewRow = Nothing
             ' After the sort the new row may be anywhere, so it is found by ID. Cells(1) is the
             ' start-time cell. If no ID matches, the current cell stays where AddNewRow left it.
             For i As Integer = 0 To WorkTimeDataGridView.Rows.Count - 1
-                returnval = WorkTimeDataGridView.Rows(i)
-                If CType(returnval.DataBoundItem, WorkTime).ID = newrow.ID Then
-                    WorkTimeDataGridView.CurrentCell = returnval.Cells(1)
+                currWorkTimeRow = WorkTimeDataGridView.Rows(i)
+                If CType(currWorkTimeRow.DataBoundItem, WorkTime).ID = newrow.ID Then
+                    WorkTimeDataGridView.CurrentCell = currWorkTimeRow.Cells(1)
                     Exit For
                 End If
             Next
