@@ -25,12 +25,12 @@ Public Class CommonWorkItem
 #Region " Methods - Base "
     Protected Overrides Sub OnRunStarted()
         Try
-            Dim Sender As String = ""
+            Dim CurrentStep As String = ""
             Try
-                Sender = "Reading application object from file."
+                CurrentStep = "Reading application object from file."
                 mApplication = LordeNo.Library.Application.GetApplication
 
-                Sender = "Application object successfully read from file."
+                CurrentStep = "Application object successfully read from file."
                 If My.Application.Info.AssemblyName = "SOF Master" Then
                     mApplicationMode = ApplicationModes.SOF
                 Else
@@ -53,12 +53,12 @@ Public Class CommonWorkItem
                     mApplication.AppOptions.GetItem("AvailableVersion").Value = "1.0.0.0"
                 End If
 
-                Sender = "Storing application object to file."
+                CurrentStep = "Storing application object to file."
                 StoreApplication()
-                Sender = "Application object successfully stored to file."
+                CurrentStep = "Application object successfully stored to file."
             Catch ex As Exception
                 ErrorHandling.DisplayError(ex)
-                ErrorHandling.DisplayAltErrorMsg(Sender)
+                ErrorHandling.DisplayAltErrorMsg(CurrentStep)
                 ErrorHandling.DisplayAltErrorMsg(ex.StackTrace)
                 OnModuleFailed()
                 Exit Sub
@@ -89,7 +89,6 @@ Public Class CommonWorkItem
             mWorkspace.Show(GetEditorDeck)
 
             'Open a file at startup if we have been passed one in the command line...
-            Dim ofd As New OpenFileDialog
             Dim FilePathArray() As String = System.Environment.GetCommandLineArgs
             Try
                 If FilePathArray.Length = 2 Then
@@ -449,7 +448,7 @@ Public Class CommonWorkItem
         TSB.Name = "FileSaveTsb"
         TSB.ToolTipText = "Save"
         UIExtensionSites(UIExtConstants.TOOLSTRIP).Add(TSB)
-        UIExtensionSites(UIExtConstants.TOOLSTRIP).Add((New ToolStripSeparator))
+        UIExtensionSites(UIExtConstants.TOOLSTRIP).Add(New ToolStripSeparator)
         Commands("SaveWorkspace").AddInvoker(TSB, "Click")
 
         TSB = New ToolStripButton(My.Resources.PrintHS)
@@ -476,7 +475,7 @@ Public Class CommonWorkItem
         UIExtensionSites(UIExtConstants.TOOLSTRIP).Add(TSB)
         Commands("ExportRTF").AddInvoker(TSB, "Click")
 
-        UIExtensionSites(UIExtConstants.TOOLSTRIP).Add((New ToolStripSeparator))
+        UIExtensionSites(UIExtConstants.TOOLSTRIP).Add(New ToolStripSeparator)
 
         TSB = New ToolStripButton(My.Resources.LoadTemplate)
         TSB.Name = "StatementSwitchTemplate"
@@ -1661,7 +1660,7 @@ Public Class CommonWorkItem
         Dim StartHTMLPos As Integer = Encoding.UTF8.GetByteCount(Builder.ToString)
         Builder.Append(StartHtml)
 
-        Dim FragmentStart As Object = Encoding.UTF8.GetByteCount(Builder.ToString)
+        Dim FragmentStart As Integer = Encoding.UTF8.GetByteCount(Builder.ToString)
 
         Builder.Append(HTML)
 
@@ -1698,7 +1697,7 @@ Public Class CommonWorkItem
 #Region " Methods - Customer Comments "
     Private Sub OnEditUserFeedback(ByVal Trigger As String)
         Try
-            Dim UserName As String = String.Empty
+            Dim Prompt As String = String.Empty
             Dim EventTime As DateTime = Now
             Dim InstallationGUID As String = mApplication.AppOptions.GetItem("InstallationGUID").Value
             Using WebService As New Service1
@@ -1716,11 +1715,11 @@ Public Class CommonWorkItem
                         WebService.hAsync(My.Application.Info.AssemblyName, EventTime, UFF.ResponseTextBox.Text, InstallationGUID)
                     End If
                 Else
-                    UserName = WebService.g(My.Application.Info.AssemblyName, EventTime, Trigger, InstallationGUID)
-                    If Len(UserName) > 0 Then
+                    Prompt = WebService.g(My.Application.Info.AssemblyName, EventTime, Trigger, InstallationGUID)
+                    If Len(Prompt) > 0 Then
                         'Display the user comment form
                         Dim UFF As New UserFeedbackForm
-                        UFF.Initialize(UserName)
+                        UFF.Initialize(Prompt)
                         UFF.ShowDialog()
                         If Len(UFF.ResponseTextBox.Text) > 0 Then
                             'Upload it to the server.

@@ -19,9 +19,8 @@ Public Class PageSetup
             End If
             myPageSetupDialog.PageSettings = myPageSettings
             myPageSetupDialog.PageSettings.Landscape = Landscape
-            Dim r = myPageSetupDialog.ShowDialog
             ' Any result other than Cancel applies the dialog's settings.
-            If Not r = System.Windows.Forms.DialogResult.Cancel Then
+            If Not myPageSetupDialog.ShowDialog = System.Windows.Forms.DialogResult.Cancel Then
                 Landscape = myPageSetupDialog.PageSettings.Landscape()
                 If Landscape Then
                     ' The paper size is given portrait, so for landscape the width and height are
