@@ -199,6 +199,9 @@ Public NotInheritable Class ModuleHost
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Answers.Clear() ' answers given before the host are for the dialogs of its module's start
+        ' A closed statement's builder stays in the work item. Left to the finalizer, Mono disposes
+        ' its tool strip's combo box there, after the box's font may be gone.
+        If Work IsNot Nothing Then CType(Work.SmartParts("StatementBuilder"), Control)?.Dispose()
         Shell.Dispose()
         Application.DoEvents()
         ' Parts the module let go of are finalized here, not all at once when the test domain unloads.
